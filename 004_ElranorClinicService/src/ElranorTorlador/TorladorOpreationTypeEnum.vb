@@ -1,0 +1,15 @@
+Imports System.Data.SqlClient
+Imports Elranor.Core
+Imports Elranor.Core.LocalSetting
+
+Namespace ElranorTorlador
+    ''' <summary>
+    ''' Values count from zero in order, so add new ones at the end.
+    ''' </summary>
+    Public Enum TorladorOpreationTypeEnum
+        Sale
+        SaleReturn
+        Purchase
+        PurchaseReturn
+    End Enum
+End Namespace
