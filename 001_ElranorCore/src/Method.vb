@@ -112,6 +112,7 @@ Public Module Method
         Return (-1 <> index)
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function FromStringToDict(ByVal DataS As String, Optional IsEncrypted As Boolean = False) As Dictionary(Of String, Object)
         Dim Dict As New Dictionary(Of String, Object)
         Dim Cry As New Crypto

@@ -173,7 +173,7 @@ END
 
     End Function
 
-    Public Sub RefreshCS(LocalSetting As LocalSetting)
+    Public Sub RefreshCS(LocalSetting As LocalSetting.LocalSetting)
         Dim SqlAuthont As Boolean = False
         Dim AthachedDB As Boolean = False
         Dim ServerN As String = ""
