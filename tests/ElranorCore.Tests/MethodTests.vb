@@ -52,13 +52,13 @@ Public Class MethodTests
 
     <Fact>
     Public Sub QuotaCountsSegmentsByAlphabet()
-        Dim Sms As New SMS.SMS("user", "pass", "Clinic")
+        Dim Gateway As New SMS.SMS("user", "pass", "Clinic")
         Dim Remaining, Single_ As Integer
-        Assert.Equal(1, Sms.GetQuota("a" & vbLf & "b", Remaining, Single_))
+        Assert.Equal(1, Gateway.GetQuota("a" & vbLf & "b", Remaining, Single_))
         Assert.Equal({156, 160}, {Remaining, Single_})
-        Assert.Equal(2, Sms.GetQuota(New String("a"c, 161), Remaining, Single_))
+        Assert.Equal(2, Gateway.GetQuota(New String("a"c, 161), Remaining, Single_))
         Assert.Equal({129, 145}, {Remaining, Single_})
-        Assert.Equal(2, Sms.GetQuota(New String("م"c, 71), Remaining, Single_))
+        Assert.Equal(2, Gateway.GetQuota(New String("م"c, 71), Remaining, Single_))
         Assert.Equal({57, 64}, {Remaining, Single_})
     End Sub
 
