@@ -57,6 +57,8 @@ namespace Torlador
 
         public Service(int sslKind, string userName, string password)
         {
+            // The base address comes from the host program's TorladorUrl app setting, else the real host.
+            var baseUrl = System.Configuration.ConfigurationManager.AppSettings["TorladorUrl"] ?? "https://torlador.sfda.gov.sa/ws/";
             // Transport security with Basic HTTP authentication, so the user name and password
             // travel in the HTTP header over TLS; the message credential type has no effect in
             // Transport mode.
@@ -79,43 +81,43 @@ namespace Torlador
             binding.OpenTimeout = new TimeSpan(0, 10, 0);
             binding.CloseTimeout = new TimeSpan(0, 10, 0);
 
-            DrugListService = new DrugListServiceClient(binding, new EndpointAddress("https://torlador.sfda.gov.sa/ws/DrugListService/DrugListService"));
+            DrugListService = new DrugListServiceClient(binding, new EndpointAddress(baseUrl + "DrugListService/DrugListService"));
             DrugListService.ClientCredentials.UserName.UserName = userName;
             DrugListService.ClientCredentials.UserName.Password = password;
 
-            ErrorCodeListService = new ErrorCodeListServiceClient(binding, new EndpointAddress("https://torlador.sfda.gov.sa/ws/ErrorCodeListService/ErrorCodeListService"));
+            ErrorCodeListService = new ErrorCodeListServiceClient(binding, new EndpointAddress(baseUrl + "ErrorCodeListService/ErrorCodeListService"));
             ErrorCodeListService.ClientCredentials.UserName.UserName = userName;
             ErrorCodeListService.ClientCredentials.UserName.Password = password;
 
-            PharmacySaleService = new PharmacySaleServiceClient(binding, new EndpointAddress("https://torlador.sfda.gov.sa/ws/PharmacySaleService/PharmacySaleService"));
+            PharmacySaleService = new PharmacySaleServiceClient(binding, new EndpointAddress(baseUrl + "PharmacySaleService/PharmacySaleService"));
             PharmacySaleService.ClientCredentials.UserName.UserName = userName;
             PharmacySaleService.ClientCredentials.UserName.Password = password;
 
-            PharmacySaleCancelService = new PharmacySaleCancelServiceClient(binding, new EndpointAddress("https://torlador.sfda.gov.sa/ws/PharmacySaleCancelService/PharmacySaleCancelService"));
+            PharmacySaleCancelService = new PharmacySaleCancelServiceClient(binding, new EndpointAddress(baseUrl + "PharmacySaleCancelService/PharmacySaleCancelService"));
             PharmacySaleCancelService.ClientCredentials.UserName.UserName = userName;
             PharmacySaleCancelService.ClientCredentials.UserName.Password = password;
 
-            ReturnService = new ReturnServiceClient(binding, new EndpointAddress("https://torlador.sfda.gov.sa/ws/ReturnService/ReturnService"));
+            ReturnService = new ReturnServiceClient(binding, new EndpointAddress(baseUrl + "ReturnService/ReturnService"));
             ReturnService.ClientCredentials.UserName.UserName = userName;
             ReturnService.ClientCredentials.UserName.Password = password;
 
-            AcceptService = new AcceptServiceClient(binding, new EndpointAddress("https://torlador.sfda.gov.sa/ws/AcceptService/AcceptService"));
+            AcceptService = new AcceptServiceClient(binding, new EndpointAddress(baseUrl + "AcceptService/AcceptService"));
             AcceptService.ClientCredentials.UserName.UserName = userName;
             AcceptService.ClientCredentials.UserName.Password = password;
 
-            AcceptDispatchService = new AcceptDispatchServiceClient(binding, new EndpointAddress("https://torlador.sfda.gov.sa/ws/AcceptDispatchService/AcceptDispatchService"));
+            AcceptDispatchService = new AcceptDispatchServiceClient(binding, new EndpointAddress(baseUrl + "AcceptDispatchService/AcceptDispatchService"));
             AcceptDispatchService.ClientCredentials.UserName.UserName = userName;
             AcceptDispatchService.ClientCredentials.UserName.Password = password;
 
-            DispatchDetailService = new DispatchDetailServiceClient(binding, new EndpointAddress("https://torlador.sfda.gov.sa/ws/DispatchDetailService/DispatchDetailService"));
+            DispatchDetailService = new DispatchDetailServiceClient(binding, new EndpointAddress(baseUrl + "DispatchDetailService/DispatchDetailService"));
             DispatchDetailService.ClientCredentials.UserName.UserName = userName;
             DispatchDetailService.ClientCredentials.UserName.Password = password;
 
-            StakeholderListService = new StakeholderListServiceClient(binding, new EndpointAddress("https://torlador.sfda.gov.sa/ws/StakeholderListService/StakeholderListService"));
+            StakeholderListService = new StakeholderListServiceClient(binding, new EndpointAddress(baseUrl + "StakeholderListService/StakeholderListService"));
             StakeholderListService.ClientCredentials.UserName.UserName = userName;
             StakeholderListService.ClientCredentials.UserName.Password = password;
 
-            PackageQueryService = new PackageQueryServiceClient(binding, new EndpointAddress("https://torlador.sfda.gov.sa/ws/PackageQueryService/PackageQueryService"));
+            PackageQueryService = new PackageQueryServiceClient(binding, new EndpointAddress(baseUrl + "PackageQueryService/PackageQueryService"));
             PackageQueryService.ClientCredentials.UserName.UserName = userName;
             PackageQueryService.ClientCredentials.UserName.Password = password;
 
