@@ -18,7 +18,7 @@ export MONO_IOMAP=all
 runner="$(dotnet nuget locals global-packages -l | sed 's/^[^:]*: *//')/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 passed=0; failed=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
-  out=$(http_proxy=http://127.0.0.1:8080 mono "$runner" "$dll" -nologo 2>&1)
+  out=$(http_proxy=http://127.0.0.1:8080 xvfb-run -a mono "$runner" "$dll" -nologo 2>&1)
   echo "$out" | grep -vE '^\s+at '
   line=$(echo "$out" | grep -E 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+' | tail -1)
   if [ -z "$line" ]; then failed=$((failed + 1)); continue; fi
