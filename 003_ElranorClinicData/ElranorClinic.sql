@@ -483,3 +483,23 @@ CREATE TABLE [dbo].[A1_PurchaseInvocesWorks] (
  [SN] nvarchar(255), [BN] nvarchar(255), [ExpierdDate] date, [Torlador_NotificationID] nvarchar(255),
  [Torlador_RC] nvarchar(50), [Count] float
 );
+
+-- Tables of the service's per-tick steps (issue 6): archives of sms and EventViewer, user notes with an SMS alarm, documents for the document server.
+CREATE TABLE [dbo].[sms_Archive] (
+ [SmsID] int NOT NULL, [SmsFrom] nvarchar(255), [SmsToName] nvarchar(255), [SmsToNum] nvarchar(max),
+ [SmsText] nvarchar(max), [SmsType] nvarchar(255), [SmsEvent] nvarchar(max), [SmsDateTime] date, [Time] time(0),
+ [SmsStatue] bit, [SmsToID] nvarchar(50), [SmsAppID] int, [Code] nvarchar(255), [AccountSenderName] nvarchar(255),
+ [APIResponse] nvarchar(max), [Disabled] bit, [IsScheduled] bit
+);
+CREATE TABLE [dbo].[EventViewer_Archive] (
+ [Name] nvarchar(255), [Type] nvarchar(50), [DateTime] datetime, [DeviceName] nvarchar(255),
+ [LoginUserName] nvarchar(255), [LoginUserID] int, [Comment] nvarchar(max)
+);
+CREATE TABLE [dbo].[UserNotes] (
+ [NoteID] int IDENTITY(1,1) NOT NULL PRIMARY KEY, [UserName] nvarchar(255), [Note] nvarchar(max),
+ [AlarmDateTime] datetime, [SmsNumber] nvarchar(50), [SmsSent] bit
+);
+CREATE TABLE [dbo].[OnlineDocuments] (
+ [DocID] int IDENTITY(1,1) NOT NULL PRIMARY KEY, [FileName] nvarchar(255), [FileData] varbinary(max),
+ [Synced] bit, [SyncDate] datetime
+);

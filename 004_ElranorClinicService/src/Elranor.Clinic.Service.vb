@@ -103,8 +103,8 @@ Module Methodes
             ' Only these exact strings are recognised.
             Case "EnjazSMS" : OutApiType = SMS.OutApiTypeEnum.EnjazSMS
             Case "JawalB SMS" : OutApiType = SMS.OutApiTypeEnum.JawalBSMS
-            Case "4jawaly.net" : OutApiType = SMS.OutApiTypeEnum._4jawaly_net
-            Case "4jawaly.com" : OutApiType = SMS.OutApiTypeEnum._4jawaly_com
+            Case "4jawaly.net" : OutApiType = SMS.OutApiTypeEnum.FourJawalyDotNet
+            Case "4jawaly.com" : OutApiType = SMS.OutApiTypeEnum.FourJawalyDotCom
         End Select
         ' SMS
         SMSFunction = New SMS(SmsUserName, SmsUserPass,

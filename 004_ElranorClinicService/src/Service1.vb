@@ -194,15 +194,15 @@ Public Class Service1
                 ElranorAppLS.TryGetValue("SetOwnerSms_Enb", OwnerSmsEnabled)
                 ' The windows arrive as one stored string. Rows need StartTime, EndTime and Name
                 ' columns, and rows with any of them null are skipped.
-                Dim SetOwnerSms_TimesEnabled As String = JS.Core.Global.Sl.Get(Of DataSources).GetObject("select value from [values] where Name = 'SetOwnerSms_TimesEnabled'", Nothing)
+                Dim SetOwnerSms_TimesEnabled As String = JS.Core.Global.Storage.GetObject("select value from [values] where Name = 'SetOwnerSms_TimesEnabled'", Nothing)
                 Method.FillDataSetFromString(SmsOwnerSmsTimesDT, SetOwnerSms_TimesEnabled)
-                Dim CultureInfo = Method.GetCultureThread("en", True, Method.ShortDataF, Method.LhortDataF)
+                Dim CultureInfo = Method.GetCultureThread("en", True, Constats.ShortDataF, Constats.LhortDataF)
                 Threading.Thread.CurrentThread.CurrentCulture = CultureInfo
                 Threading.Thread.CurrentThread.CurrentUICulture = CultureInfo
                 LoadedThreadInfo = CultureInfo
 
-                Dim clinicSetting As New Core.ClinicSetting(ElranorAppLS, CultureInfo)
-                Global.JS.Core.Global.Sl.Register(Of Core.ClinicSetting)(clinicSetting, True)
+                Dim clinicSetting As New Core.Models.ClinicSetting(ElranorAppLS, CultureInfo)
+                Global.JS.Core.Global.Sl.Register(Of Core.Models.ClinicSetting)(clinicSetting, True)
 
                 Dim SetShopSetting_Torlador_AutoUploadEnb As Boolean = False
                 ElranorAppLS.TryGetValue("SetShopSetting_Torlador_AutoUploadEnb", SetShopSetting_Torlador_AutoUploadEnb)

@@ -221,7 +221,7 @@ LEFT JOIN
 
             ' Buffered is True, so Dapper materialises a List. The conversion to the List return
             ' type relies on this.
-            Dim result As IEnumerable(Of TorladorOpreationItem) = JS.Core.Global.Storage.Connection(Nothing).Query(Of TorladorOpreationItem)(sql, Nothing, Nothing, True, Nothing, Nothing)
+            Dim result As IEnumerable(Of TorladorOpreationItem) = JS.Core.Global.Storage.Connection(Nothing).Query(Of TorladorOpreationItem)(sql, buffered:=True)
             Return result
         End Function
 
@@ -267,7 +267,7 @@ LEFT JOIN
             End If
 
             'Group Items By User Name
-            Dim itemsGroupedByUserName = itemsThatCanBeUploaded.GroupBy(Function(j) New With {j.Torlador_UserName}).ToList()
+            Dim itemsGroupedByUserName = itemsThatCanBeUploaded.GroupBy(Function(j) New With {Key j.Torlador_UserName}).ToList()
 
             ' The credentials come from the first item of each group.
             For Each userGroup In itemsGroupedByUserName
@@ -301,7 +301,7 @@ LEFT JOIN
                     If options.Type = TorladorOpreationTypeEnum.Sale Then
 
                         'It is good to have new chunk per toGln
-                        Dim subGroupByToGln = chunkSubItems.GroupBy(Function(j) New With {j.Torlador_TOGLN}).ToList()
+                        Dim subGroupByToGln = chunkSubItems.GroupBy(Function(j) New With {Key j.Torlador_TOGLN}).ToList()
 
                         For Each subGroup In subGroupByToGln
 
@@ -344,7 +344,7 @@ LEFT JOIN
                     ElseIf options.Type = TorladorOpreationTypeEnum.SaleReturn Then
 
                         'It is good to have new chunk per toGln
-                        Dim subGroupByToGln = chunkSubItems.GroupBy(Function(j) New With {j.Torlador_TOGLN}).ToList()
+                        Dim subGroupByToGln = chunkSubItems.GroupBy(Function(j) New With {Key j.Torlador_TOGLN}).ToList()
 
                         For Each subGroup In subGroupByToGln
 
@@ -401,7 +401,7 @@ LEFT JOIN
                     ElseIf options.Type = TorladorOpreationTypeEnum.PurchaseReturn Then
 
                         'It is good to have new chunk per toGln
-                        Dim subGroupByToGln = chunkSubItems.GroupBy(Function(j) New With {j.Torlador_TOGLN}).ToList()
+                        Dim subGroupByToGln = chunkSubItems.GroupBy(Function(j) New With {Key j.Torlador_TOGLN}).ToList()
 
                         For Each subGroup In subGroupByToGln
 
