@@ -57,14 +57,12 @@ Namespace Component
             Dim Text = GetText()
             If Text Is Nothing Then Return False
             Dim Res = Sms.SendSms(Numbers, Text, "")
-            Par.Add("@SmsStatue", Res.Sent)
-            Par.Add("@APIResponse", Res.APIResponse)
-            Par.Add("@Disabled", Res.ShouldDisableSMS)
             If Dt.Rows.Count > 0 Then
-                Par.Add("@SmsID", Dt.Rows(0)("SmsID"))
-                Par.Add("@SmsEvent", Convert.ToString(Dt.Rows(0)("SmsEvent")) & vbCrLf & vbCrLf & Res.Result)
-                Sql.SetData("UPDATE sms SET SmsEvent = @SmsEvent, SmsStatue = @SmsStatue, APIResponse = @APIResponse, Disabled = @Disabled WHERE SmsID = @SmsID", Par)
+                RecordAnswer(Dt.Rows(0)("SmsID"), Dt.Rows(0)("SmsEvent"), Res)
             Else
+                Par.Add("@SmsStatue", Res.Sent)
+                Par.Add("@APIResponse", Res.APIResponse)
+                Par.Add("@Disabled", Res.ShouldDisableSMS)
                 Par.Add("@SmsEvent", Res.Result)
                 Par.Add("@SmsToNum", Numbers)
                 Par.Add("@SmsText", Text)
@@ -76,6 +74,13 @@ values ('" & ServiceName & "',@SmsType,@SmsToNum,@SmsText,@SmsType,@SmsEvent,con
             Return Res.Sent OrElse Res.ShouldDisableSMS
         End Function
 
+        ''' <summary>Records the gateway's answer on a logged sms row, after the row's earlier events.</summary>
+        Private Shared Sub RecordAnswer(SmsID As Object, PreviousEvent As Object, Res As SMS.SMS.SmsInfo)
+            Sql.SetData("UPDATE sms SET SmsStatue = @SmsStatue, SmsEvent = @SmsEvent, APIResponse = @APIResponse, Disabled = @Disabled WHERE SmsID = @SmsID",
+                        New Dictionary(Of String, Object) From {{"@SmsID", SmsID}, {"@SmsStatue", Res.Sent}, {"@APIResponse", Res.APIResponse}, {"@Disabled", Res.ShouldDisableSMS},
+                        {"@SmsEvent", If(IsDBNull(PreviousEvent), "", PreviousEvent & vbCrLf & vbCrLf) & Res.Result}})
+        End Sub
+
         Friend Shared Function IsTrue(Value As Object) As Boolean
             Return Not IsDBNull(Value) AndAlso CBool(Value)
         End Function
@@ -85,10 +90,7 @@ values ('" & ServiceName & "',@SmsType,@SmsToNum,@SmsText,@SmsType,@SmsEvent,con
             If Sms Is Nothing Then Exit Sub
             Dim Dt = Sql.GetDataTable("select SmsID, SmsToNum, SmsText, SmsEvent, AccountSenderName from sms where IsScheduled = 1 and (SmsStatue = 0 or SmsStatue is null) and (Disabled = 0 or Disabled is null)")
             For Each Row As DataRow In Dt.Rows
-                Dim Res = Sms.SendSms(Convert.ToString(Row("SmsToNum")), Convert.ToString(Row("SmsText")), Convert.ToString(Row("AccountSenderName")))
-                Dim Par As New Dictionary(Of String, Object) From {{"@SmsID", Row("SmsID")}, {"@SmsStatue", Res.Sent}, {"@APIResponse", Res.APIResponse}, {"@Disabled", Res.ShouldDisableSMS},
-                    {"@SmsEvent", If(IsDBNull(Row("SmsEvent")), "", Row("SmsEvent") & vbCrLf & vbCrLf) & Res.Result}}
-                Sql.SetData("UPDATE sms SET SmsStatue = @SmsStatue, SmsEvent = @SmsEvent, APIResponse = @APIResponse, Disabled = @Disabled WHERE SmsID = @SmsID", Par)
+                RecordAnswer(Row("SmsID"), Row("SmsEvent"), Sms.SendSms(Convert.ToString(Row("SmsToNum")), Convert.ToString(Row("SmsText")), Convert.ToString(Row("AccountSenderName"))))
             Next
         End Sub
 
