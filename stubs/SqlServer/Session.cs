@@ -261,11 +261,11 @@ class Session : IDisposable
                 } while (rd.NextResult());
             if (sp) Run("RELEASE SAVEPOINT tds_batch");
         }
-        catch (PostgresException e) when (e.SqlState == "42P08" && pars != null && pars.Any(p => p.t == NpgsqlDbType.Unknown && p.v is string))
+        catch (PostgresException e) when (e.SqlState == "42P08" && pars != null && pars.Any(p => p.t == NpgsqlDbType.Unknown && p.v is null or string))
         {
-            // A string parameter used where PostgreSQL deduces two types (varchar and text) is sent again as text.
+            // A string or NULL parameter used where PostgreSQL deduces two types (varchar and text) is sent again as text.
             if (sp) Run("ROLLBACK TO SAVEPOINT tds_batch");
-            return Exec(ch, sql, pars.Select(p => p.t == NpgsqlDbType.Unknown && p.v is string ? (p.name, p.v, NpgsqlDbType.Text) : p).ToList(), w, done);
+            return Exec(ch, sql, pars.Select(p => p.t == NpgsqlDbType.Unknown && p.v is null or string ? (p.name, p.v, NpgsqlDbType.Text) : p).ToList(), w, done);
         }
         catch
         {

@@ -111,7 +111,7 @@ public static class Translator
             if (t.K == K.Word && Starts.Contains(t.S) && cur.Count > 0 && NewStatement(cur, t, caseDepth)) Cut();
             if (t.Is("CASE")) caseDepth++;
             else if (t.Is("END") && caseDepth > 0) caseDepth--;
-            else if (t.Is("END") || t.Is("ELSE") || t.Is("BEGIN") && !(i + 1 < ts.Count && (ts[i + 1].Is("TRAN") || ts[i + 1].Is("TRANSACTION")))) { cur.Add(t); Cut(); continue; }
+            else if (t.Is("END") || t.Is("ELSE") && caseDepth == 0 || t.Is("BEGIN") && !(i + 1 < ts.Count && (ts[i + 1].Is("TRAN") || ts[i + 1].Is("TRANSACTION")))) { cur.Add(t); Cut(); continue; }
             cur.Add(t);
         }
         Cut();

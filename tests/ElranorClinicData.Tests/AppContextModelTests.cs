@@ -8,8 +8,11 @@ using Xunit;
 
 namespace Elranor.Clinic.Data.Tests
 {
+    [Collection("ClinicDb")]
     public class AppContextModelTests
     {
+        static AppContextModelTests() => DbConfiguration.SetConfiguration(new FixedManifestToken());
+
         private class FixedManifestToken : DbConfiguration
         {
             public FixedManifestToken() => SetManifestTokenResolver(new ManifestToken());
@@ -22,7 +25,6 @@ namespace Elranor.Clinic.Data.Tests
         [Fact]
         public void ModelMapsEveryEntityToItsTable()
         {
-            DbConfiguration.SetConfiguration(new FixedManifestToken());
             var edmx = new StringBuilder();
             using (var context = new AppContext())
             using (var writer = XmlWriter.Create(edmx))
@@ -36,6 +38,20 @@ namespace Elranor.Clinic.Data.Tests
             var weight = XDocument.Parse(edmx.ToString()).Descendants().First(e => e.Name.LocalName == "EntityType" && e.Attribute("Name").Value == "CustomerEntity")
                 .Elements().Single(e => e.Attribute("Name")?.Value == "Weight");
             Assert.Equal(new[] { "5", "2" }, new[] { weight.Attribute("Precision").Value, weight.Attribute("Scale").Value });
+        }
+
+        [Fact]
+        public void QueriesThatEndInCaseElseRunOnTheClinicDatabase()
+        {
+            ClinicDb.Use();
+            var id = ClinicDb.Insert("insert into CustomerNote (UserName, Titile, Comment) values (N'nurse', N'Visit', null)");
+            using (var context = new AppContext())
+            {
+                Assert.True(context.CustomerNotes.Any());
+                Assert.True(context.CustomerNotes.Any(n => n.ID == id));
+                Assert.False(context.CustomerNotes.Any(n => n.ID == -id));
+                Assert.Equal("Visit: ", context.CustomerNotes.Where(n => n.ID == id).Select(n => n.Titile + ": " + n.Comment).Single());
+            }
         }
     }
 }

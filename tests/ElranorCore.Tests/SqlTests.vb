@@ -76,6 +76,9 @@ Public Class SqlTests
         InsertIfNotExist("[Values]", "Name", Key)
         InsertIfNotExist("[Values]", "Name", Key)
         Assert.Equal(1, CInt(GetObject("select count(*) from [Values] where Name = @Name", New Dictionary(Of String, Object) From {{"@Name", Key}})))
+        Dim Nulls = CInt(GetObject("select count(*) from CustomerNote where Titile is null"))
+        InsertIfNotExist("CustomerNote", "Titile", Nothing)
+        Assert.Equal(Nulls + 1, CInt(GetObject("select count(*) from CustomerNote where Titile is null")))
     End Sub
 
     <Fact>
