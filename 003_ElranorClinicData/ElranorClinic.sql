@@ -484,7 +484,7 @@ CREATE TABLE [dbo].[A1_PurchaseInvocesWorks] (
  [Torlador_RC] nvarchar(50), [Count] float
 );
 
--- Tables of the service's per-tick steps (issue 6): archives of sms and EventViewer, user notes with an SMS alarm, documents for the document server.
+-- Tables of the service's per-tick steps: archives of sms and EventViewer, user notes with an SMS alarm, documents for the document server.
 CREATE TABLE [dbo].[sms_Archive] (
  [SmsID] int NOT NULL, [SmsFrom] nvarchar(255), [SmsToName] nvarchar(255), [SmsToNum] nvarchar(max),
  [SmsText] nvarchar(max), [SmsType] nvarchar(255), [SmsEvent] nvarchar(max), [SmsDateTime] date, [Time] time(0),

@@ -4,6 +4,7 @@
 # script through Elranor.Core's Sql.AttachDB), the service's LocalSetting file and the encrypted
 # SettingForAll row. The service's config file is pointed at the Torlador and 4jawaly stand-ins.
 set -e
+trap 'echo "start-service: failed: $BASH_COMMAND" >&2' ERR
 root=$(cd "$(dirname "$0")/.." && pwd)
 bin="$root/004_ElranorClinicService/src/bin/Debug/net48"
 lock="${TMPDIR:-/tmp}/Elranor.Clinic.Service.lock"
@@ -20,21 +21,30 @@ bash "$root/scripts/start-standins.sh"
 [ -f "$bin/Elranor.Clinic.Service.exe" ] || dotnet build "$root/004_ElranorClinicService/src/ElranorClinicService.vbproj" -nologo -v q
 sed -i -e 's#key="TorladorUrl" value="[^"]*"#key="TorladorUrl" value="https://127.0.0.1:8443/ws/"#' \
   -e 's#key="Jawaly4Url" value="[^"]*"#key="Jawaly4Url" value="http://127.0.0.1:8080/api/v1/"#' "$bin/Elranor.Clinic.Service.exe.config"
-setup=$(mktemp --suffix=.cs)
-cat >"$setup" <<EOF
-using Elranor.Core;
+setup=$(mktemp -d); trap 'rm -rf "$setup"' EXIT
+cat >"$setup/Setup.cs" <<EOF
+using System;
+using System.Linq;
+class Setup {
+static void Step(string name, Action step) {
+  try { step(); } catch (Exception e) { Console.Error.WriteLine("start-service: " + name + " failed: " + e.GetType().FullName + ": " + e.Message); Environment.Exit(1); }
+}
+static void Main() {
 var ls = new Elranor.Core.LocalSetting.LocalSetting("Elranor.Clinic.Service", "", false);
+Step("writing the service's settings file " + ls.FilePath, () => {
 if (!System.IO.File.Exists(ls.FilePath)) {
   foreach (var kv in new[] { "ServerName=127.0.0.1", "DBName=ElranorClinic", "SQlAuthontication=True", "AthachedDB=False",
       "UserName=elranor", "PassWord=Elranor.2026", "DBPath=$root/003_ElranorClinicData/ElranorClinic.sql" })
     ls.AppLSettingsSet(kv.Split('=')[0], kv.Substring(kv.IndexOf('=') + 1));
   ls.SaveLocalSettings();
 }
-ls.LoadLocalSetting();
-System.Func<string, string> S = k => (string)ls.AppLSettingsGet(k, "");
+ls.LoadLocalSetting(); });
+Func<string, string> S = k => (string)ls.AppLSettingsGet(k, "");
+Step("attaching the clinic database " + S("DBName") + " on " + S("ServerName"), () => {
 if (!Elranor.Core.Sql.Sql.ISDataBaseExist(true, S("ServerName"), S("DBName"), S("UserName"), S("PassWord")))
-  Elranor.Core.Sql.Sql.AttachDB(true, S("ServerName"), S("DBName"), S("DBPath"), S("UserName"), S("PassWord"));
-Elranor.Core.Sql.Sql.RefreshCS(ls);
+  Elranor.Core.Sql.Sql.AttachDB(true, S("ServerName"), S("DBName"), S("DBPath") == "" ? "$root/003_ElranorClinicData/ElranorClinic.sql" : S("DBPath"), S("UserName"), S("PassWord"));
+Elranor.Core.Sql.Sql.RefreshCS(ls); });
+Step("writing the SettingForAll row", () => {
 if (Elranor.Core.Sql.Sql.GetObject("select count(*) from [Values] where Name = 'SettingForAll'").ToString() == "0") {
   var text = string.Join("_@@_", new[] { "SmsUserName_\$\$_clinic", "SmsUserPass_\$\$_clinic123", "SmsSenderName_\$\$_CLINIC",
     "SmsZipCode_\$\$_966", "KS_SetSmsNumbersRestrictionDialog_AllowedLocalNumberCount_\$\$_9-10",
@@ -54,11 +64,13 @@ if (Elranor.Core.Sql.Sql.GetObject("select count(*) from [Values] where Name = '
   for (int i = 0; i < data.Length; i += 200) enc.AddRange(rsa.Encrypt(data.Skip(i).Take(200).ToArray(), false));
   var par = new System.Collections.Generic.Dictionary<string, object> { { "@Value", System.Convert.ToBase64String(enc.ToArray()) } };
   Elranor.Core.Sql.Sql.SetData("insert into [Values] (Name, Value) values ('SettingForAll', @Value)", par);
-}
+} });
 Console.WriteLine("clinic database " + S("DBName") + " on " + S("ServerName") + "; settings " + ls.FilePath);
+}
+}
 EOF
-out=$(cd "$bin" && csharp -r:System.Data.dll -r:Elranor.Core.dll "$setup" 2>&1) || true; rm -f "$setup"; echo "$out"
-echo "$out" | grep -q "^clinic database" || exit 1
+mcs -out:"$setup/Setup.exe" -r:System.Data.dll -r:"$bin/Elranor.Core.dll" "$setup/Setup.cs"
+(cd "$bin" && MONO_PATH="$bin" mono "$setup/Setup.exe")
 if running; then echo "Elranor.Clinic.Service already runs (pid $(cat "$lock"))"; exit 0; fi
 (cd "$bin" && MONO_IOMAP=all http_proxy=http://127.0.0.1:8080 mono-service -l:"$lock" -d:"$bin" -m:Elranor.Clinic.Service Elranor.Clinic.Service.exe)
 for i in $(seq 10); do running && break; sleep 1; done

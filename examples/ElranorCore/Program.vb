@@ -28,7 +28,14 @@ Module Program
         End If
         Dlg.ShowDialog()
         Dim Server = Dlg.CBServerName.Text, Db = Dlg.CBDataBaseName.Text, IsSqlLogin = Dlg.CBSqlLoginMode.Checked
-        Console.WriteLine("Database " & Db & " on " & Server & " exists: " & ISDataBaseExist(IsSqlLogin, Server, Db, Dlg.TxtSqlUserName.Text, Dlg.TxtSqlPassWord.Text))
+        Dim Exists = False
+        Try
+            Exists = ISDataBaseExist(IsSqlLogin, Server, Db, Dlg.TxtSqlUserName.Text, Dlg.TxtSqlPassWord.Text)
+        Catch ex As Data.SqlClient.SqlException
+            Console.WriteLine("Server " & Server & ": " & ex.Message)
+        End Try
+        Console.WriteLine("Database " & Db & " on " & Server & " exists: " & Exists)
+        If Not Exists Then Return
         RefreshCS(IsSqlLogin, False, Server, Db, "", Dlg.TxtSqlUserName.Text, Dlg.TxtSqlPassWord.Text)
         For Each T In GetTablesInfo()
             Console.WriteLine("{0,-32}{1,8} rows{2,8} KB", T.TableName, T.RowsCount, T.TotalSpaceKB)

@@ -21,7 +21,7 @@ Public Class JobTests
         Exec("insert into sms (SmsToNum, SmsText, SmsType, SmsStatue, IsScheduled, Code) values ('966500000301', @p0, 'Scheduled', 0, 1, @p1)", "S1 " & T, "S1 " & T)
         Exec("insert into OnlineDocuments (FileName, FileData, Synced) values (@p0, @p1, 0)", T & ".txt", Encoding.UTF8.GetBytes("doc " & T))
         PurchaseUnits("S1" & T)
-        WriteSettings("SetShopSetting_Torlador_AutoUploadEnb=True", "CBTorladorUserNamePasswordFromStore=True", "SetOnlineDocuments_Enb=True", "SetOnlineDocuments_ServerUrl=http://docs.clinic.test/documents/s1/")
+        Exec("delete from [Values] where Name = 'SettingForAll'")
         Dim Started = Bash()
         Dim Done = False
         Try
@@ -38,7 +38,7 @@ Public Class JobTests
         End Try
         Assert.True(Done, Started)
         Dim Id = Scalar("select DocID from OnlineDocuments")
-        Assert.Equal("doc " & T, New Net.WebClient().DownloadString($"http://127.0.0.1:8080/documents/s1/{Id}/{T}.txt"))
+        Assert.Equal("doc " & T, New Net.WebClient().DownloadString($"http://127.0.0.1:8080/documents/clinic/{Id}/{T}.txt"))
         Dim Logged = SentSince(LogStart, Log)
         Assert.Contains("Elranor Service In Start", Logged)
         Assert.Contains("Elranor service Stop", Logged)
@@ -79,13 +79,14 @@ Public Class JobTests
     Public Sub S4_OwnerSmsOfAnEndedWindowIsScheduled()
         Exec("delete from sms")
         SetOwnerWindow("Early", "00:00", "00:01")
+        Dim TodayEnded = Now.TimeOfDay >= New TimeSpan(0, 2, 0)
         LoadService().CheckOwnerSms()
-        Dim Day = Today.ToString("yyyy-MM-dd")
+        Dim Day = Today.AddDays(-1).ToString("yyyy-MM-dd")
         Dim R = Rows("select SmsToNum, SmsText, IsScheduled, SmsStatue from sms where SmsType = 'Automatic Owner Sms - Early' and Code = @p0", $"{Day} 00:00 / {Day} 00:01")
         Assert.Equal(1, R.Count)
         Assert.Equal({"966500000100", True, False}, {R(0)("SmsToNum"), CBool(R(0)("IsScheduled")), CBool(R(0)("SmsStatue"))})
         Assert.StartsWith("Income ", Convert.ToString(R(0)("SmsText")))
-        Assert.Equal(2, CInt(Scalar("select count(*) from sms")))
+        Assert.Equal(If(TodayEnded, 2, 1), CInt(Scalar("select count(*) from sms")))
     End Sub
 
     <Fact>
