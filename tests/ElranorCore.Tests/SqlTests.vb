@@ -130,5 +130,24 @@ Public Class SqlTests
         Par("@Version") = "1.1.0.0"
         SetData("update msdb.dbo.sysdac_instances set type_version = @Version where database_name = @Db", Par)
         Assert.NotNull(Checker.GetDacpacIfNeedToUpdate())
+        ' The deployment loads DacFx and its dependencies, then stops in Microsoft.Data.SqlClient, whose .NET Framework build calls Windows' kernel32.
+        ' It runs in a domain of its own that is never unloaded: the failed SqlClient connection throws again when it is finalized.
+        Dim Domain = AppDomain.CreateDomain("Deployment", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Dim Probe = CType(Domain.CreateInstanceAndUnwrap(GetType(DeploymentProbe).Assembly.FullName, GetType(DeploymentProbe).FullName), DeploymentProbe)
+        Assert.Equal("TypeInitializationException: EntryPointNotFoundException", Probe.Deploy(Db, Dacpac, CS))
     End Sub
+End Class
+
+Public Class DeploymentProbe
+    Inherits MarshalByRefObject
+
+    Public Function Deploy(Db As String, Dacpac As String, CS As String) As String
+        Dim Checker As New DacpacChecker(Db, Dacpac, CS)
+        Try
+            Checker.UpdateDataBase(Checker.GetDacpacIfNeedToUpdate())
+            Return "deployed"
+        Catch ex As Exception
+            Return ex.GetType().Name & ": " & ex.InnerException?.GetType().Name
+        End Try
+    End Function
 End Class
