@@ -30,11 +30,12 @@ static void Step(string name, Action step) {
   try { step(); } catch (Exception e) { Console.Error.WriteLine("start-service: " + name + " failed: " + e.GetType().FullName + ": " + e.Message); Environment.Exit(1); }
 }
 static void Main() {
+var schema = "$root/003_ElranorClinicData/ElranorClinic.sql";
 var ls = new Elranor.Core.LocalSetting.LocalSetting("Elranor.Clinic.Service", "", false);
 Step("writing the service's settings file " + ls.FilePath, () => {
 if (!System.IO.File.Exists(ls.FilePath)) {
   foreach (var kv in new[] { "ServerName=127.0.0.1", "DBName=ElranorClinic", "SQlAuthontication=True", "AthachedDB=False",
-      "UserName=elranor", "PassWord=Elranor.2026", "DBPath=$root/003_ElranorClinicData/ElranorClinic.sql" })
+      "UserName=elranor", "PassWord=Elranor.2026", "DBPath=" + schema })
     ls.AppLSettingsSet(kv.Split('=')[0], kv.Substring(kv.IndexOf('=') + 1));
   ls.SaveLocalSettings();
 }
@@ -42,7 +43,7 @@ ls.LoadLocalSetting(); });
 Func<string, string> S = k => (string)ls.AppLSettingsGet(k, "");
 Step("attaching the clinic database " + S("DBName") + " on " + S("ServerName"), () => {
 if (!Elranor.Core.Sql.Sql.ISDataBaseExist(true, S("ServerName"), S("DBName"), S("UserName"), S("PassWord")))
-  Elranor.Core.Sql.Sql.AttachDB(true, S("ServerName"), S("DBName"), S("DBPath") == "" ? "$root/003_ElranorClinicData/ElranorClinic.sql" : S("DBPath"), S("UserName"), S("PassWord"));
+  Elranor.Core.Sql.Sql.AttachDB(true, S("ServerName"), S("DBName"), S("DBPath") == "" ? schema : S("DBPath"), S("UserName"), S("PassWord"));
 Elranor.Core.Sql.Sql.RefreshCS(ls); });
 Step("writing the SettingForAll row", () => {
 if (Elranor.Core.Sql.Sql.GetObject("select count(*) from [Values] where Name = 'SettingForAll'").ToString() == "0") {
