@@ -5,8 +5,8 @@ Imports System.Globalization
 Imports System.Net.NetworkInformation
 
 Public Module Method
-    Private ImageExtensions As String() = {".PNG", ".JPG", ".JPEG", ".BMP", ".GIF", ".WAV"}
-    Private SoundExtensions As String() = {".MID", ".MIDI", ".WMA", ".MP3", ".OGG", ".RMA"}
+    Private ImageExtensions As String() = {".PNG", ".JPG", ".JPEG", ".BMP", ".GIF"}
+    Private SoundExtensions As String() = {".WAV", ".MID", ".MIDI", ".WMA", ".MP3", ".OGG", ".RMA"}
     Private VedioExtensions As String() = {".AVI", ".MP4", ".DIVX", ".WMV"}
     Public AllFilesExtensions As String() = ImageExtensions.Concat(SoundExtensions).ToArray.Concat(VedioExtensions).ToArray
 
@@ -125,9 +125,9 @@ Public Module Method
             Lines = DataS.Split(New String() {"_@@_"}, StringSplitOptions.None)
 
             ' The key is the text before the first "_$$_" and the value is the rest rejoined, so
-            ' "a_$$_b_$$_c" gives key "a" and value "b_$$_c". A repeated key makes ToDictionary
-            ' throw ArgumentException.
-            For Each item In Lines.ToDictionary(Of String, String)(Function(ByVal ln) ln.Split(New String() {"_$$_"}, StringSplitOptions.None)(0), Function(ByVal ln) String.Join("_$$_", ln.Split(New String() {"_$$_"}, StringSplitOptions.None).Skip(1)))
+            ' "a_$$_b_$$_c" gives key "a" and value "b_$$_c". Of a repeated key the first kept
+            ' entry wins.
+            For Each item In Lines.Select(Function(ByVal ln) New KeyValuePair(Of String, String)(ln.Split(New String() {"_$$_"}, StringSplitOptions.None)(0), String.Join("_$$_", ln.Split(New String() {"_$$_"}, StringSplitOptions.None).Skip(1))))
                 ' Entries with an empty value, or with a value containing three consecutive
                 ' spaces, are dropped. A line without "_$$_" gets an empty value and is dropped
                 ' here.
@@ -165,7 +165,7 @@ Public Module Method
         End Try
 
     End Function
-    Public Function SaveTextToFile(ByVal strData As String, ByVal FullPath As String, Optional ByVal ErrInfo As String = "") As [Boolean]
+    Public Function SaveTextToFile(ByVal strData As String, ByVal FullPath As String, Optional ByRef ErrInfo As String = "") As [Boolean]
         Dim bAns As Boolean = False
         Try
             ' Any existing file is overwritten.

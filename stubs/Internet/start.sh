@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
-# Stand-in for the internet and the SMS gateways: builds and starts it on 127.0.0.1:8080 (idempotent); --reset restores the points of accounts.json.
+# Stand-in for the internet and the SMS gateways: builds and starts it on 127.0.0.1:8080 (idempotent), with a local certificate for the gateway that it trusts for Mono; --reset restores the points of accounts.json.
 set -e
 unset http_proxy HTTP_PROXY https_proxy HTTPS_PROXY
 D="$(cd "$(dirname "$0")" && pwd)"
@@ -7,7 +7,21 @@ mkdir -p "$D/.state"
 [ "$1" = "--reset" ] && rm -f "$D/.state/points.json"
 if curl -s -o /dev/null --noproxy '*' http://127.0.0.1:8080/; then echo "internet stand-in already running on 127.0.0.1:8080"; else
   dotnet build -c Release -v q -nologo "$D/Internet.csproj" > "$D/.state/build.log" 2>&1 || { cat "$D/.state/build.log"; exit 1; }
-  cd "$D"; nohup dotnet bin/Release/net10.0/Internet.dll > .state/internet.log 2>&1 &
+  # The gateway's certificate for its HTTPS address, made once and trusted for Mono as the Torlador stand-in's is.
+  if [ ! -f "$D/.state/gateway.pem" ]; then
+    openssl req -x509 -newkey rsa:2048 -nodes -days 825 -subj "/CN=www.enjazsms.com" -addext "subjectAltName=DNS:www.enjazsms.com" \
+      -addext "basicConstraints=critical,CA:TRUE" -keyout "$D/.state/gateway.key" -out "$D/.state/gateway.pem" 2>/dev/null
+  fi
+  if [ "$(id -u)" = 0 ]; then
+    if ! cmp -s "$D/.state/gateway.pem" /usr/local/share/ca-certificates/sms-gateway-stand-in.crt; then
+      cp "$D/.state/gateway.pem" /usr/local/share/ca-certificates/sms-gateway-stand-in.crt
+      update-ca-certificates >/dev/null 2>&1
+      cert-sync /etc/ssl/certs/ca-certificates.crt >/dev/null
+    fi
+  else
+    cert-sync --user "$D/.state/gateway.pem" >/dev/null
+  fi
+  cd "$D"; nohup dotnet bin/Release/net10.0/Internet.dll .state/gateway.pem .state/gateway.key > .state/internet.log 2>&1 &
   echo $! > .state/pid
   for i in $(seq 60); do curl -s -o /dev/null --noproxy '*' http://127.0.0.1:8080/ && break; sleep 0.5; done
   curl -s -o /dev/null --noproxy '*' http://127.0.0.1:8080/ || { cat "$D/.state/internet.log"; exit 1; }

@@ -30,10 +30,10 @@ Public Class MethodTests
     End Sub
 
     <Fact>
-    Public Sub SettingsDropEmptyValuesAndRejectARepeatedKey()
+    Public Sub SettingsDropEmptyValuesAndKeepTheFirstOfARepeatedKey()
         Dim Dict = "Empty_$$__@@_Spaces_$$_a   b_@@_NoValue_@@_Kept_$$_1".FromStringToDict()
         Assert.Equal({"Kept"}, Dict.Keys.ToArray)
-        Assert.Throws(Of ArgumentException)(Function() "A_$$_1_@@_A_$$_2".FromStringToDict())
+        Assert.Equal("1", "A_$$_1_@@_A_$$_2".FromStringToDict()("A"))
         Assert.Empty("not encrypted text".FromStringToDict(True))
     End Sub
 
@@ -60,6 +60,13 @@ Public Class MethodTests
         Assert.Equal({129, 145}, {Remaining, Single_})
         Assert.Equal(2, Gateway.GetQuota(New String("م"c, 71), Remaining, Single_))
         Assert.Equal({57, 64}, {Remaining, Single_})
+    End Sub
+
+    <Fact>
+    Public Sub WaveFilesAreSoundNotImages()
+        Assert.True(IsMediaFile("call.wav", IsMediaFileType.Sound))
+        Assert.False(IsMediaFile("call.wav", IsMediaFileType.Image))
+        Assert.True(IsMediaFile("scan.png", IsMediaFileType.Image))
     End Sub
 
     Public Class Sample

@@ -17,6 +17,29 @@ Public Class SmsTests
     End Sub
 
     <Fact>
+    Public Sub DefaultGatewayKeepsTheAccountOffThePlainWire()
+        ' A proxy that only records what reaches it: a plain-HTTP request would carry the password in its first line.
+        Dim Listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Listener.Start()
+        Dim Seen = Threading.Tasks.Task.Run(Function()
+                                                 Using Client = Listener.AcceptTcpClient()
+                                                     Dim Buffer(4095) As Byte
+                                                     Return Text.Encoding.ASCII.GetString(Buffer, 0, Client.GetStream().Read(Buffer, 0, Buffer.Length))
+                                                 End Using
+                                             End Function)
+        Dim Saved = Net.WebRequest.DefaultWebProxy
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & CType(Listener.LocalEndpoint, Net.IPEndPoint).Port)
+        Try
+            Call New SMS.SMS("clinic", "clinic123", "CLINIC").GetSmsPoints()
+        Finally
+            Net.WebRequest.DefaultWebProxy = Saved
+            Listener.Stop()
+        End Try
+        Assert.StartsWith("CONNECT www.enjazsms.com:443 ", Seen.Result)
+        Assert.DoesNotContain("clinic123", Seen.Result)
+    End Sub
+
+    <Fact>
     Public Sub CustomApiSendsAndItsDisableCodeDisablesSms()
         Dim Sent = Custom("clinic", "clinic123", SMS.SMS.OutApiTypeEnum.FourJawalyDotNet).SendSms("966500000003", "مرحبا")
         Assert.True(Sent.Sent, Sent.Result)

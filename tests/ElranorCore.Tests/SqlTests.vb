@@ -70,6 +70,16 @@ Public Class SqlTests
     End Sub
 
     <Fact>
+    Public Sub AFailingStatementGivesItsConnectionBack()
+        ClinicDb.Name()
+        Dim OneConnection = CS & ";Max Pool Size=1;Connect Timeout=5"
+        For i = 1 To 2
+            Assert.Throws(Of SqlException)(Function() SetData("update NoSuchTable set x = 1", Nothing, OneConnection))
+        Next
+        Assert.Equal(1, CInt(GetObject("select 1", Nothing, OneConnection)))
+    End Sub
+
+    <Fact>
     Public Sub InsertIfNotExistLeavesOneRow()
         ClinicDb.Name()
         Dim Key = "Once" & Date.Now.Ticks

@@ -78,6 +78,29 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub AttachDialogTestsTheServerBeforeTheDatabaseIsThere()
+        Dim Said As String = Nothing
+        Using Dlg As New SqlDataBaseAttachDialog
+            Fill(Dlg, "127.0.0.1", True, "elranor", "Elranor.2026")
+            Dlg.CBDataBaseName.Text = "NotAttached" & Guid.NewGuid.ToString("N")
+            Dlg.TxtDBPath.Text = "/data/Clinic.mdf"
+            Dlg.Show()
+            Dim Answer As New Timer With {.Interval = 500}
+            AddHandler Answer.Tick, Sub()
+                                        For Each F In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot Dlg).ToList()
+                                            ' Mono's message box keeps its text in this field.
+                                            Said = CStr(F.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F))
+                                            F.Close()
+                                        Next
+                                    End Sub
+            Answer.Start()
+            C(Of Button)(Dlg, "Button7").PerformClick()
+            Answer.Stop()
+        End Using
+        Assert.Equal("Connectin has been successfully", Said)
+    End Sub
+
+    <Fact>
     Public Sub AttachDialogWindowsLogin()
         Using Dlg As New SqlDataBaseAttachDialog
             Fill(Dlg, ".\SQLEXPRESS", False, "unused", "unused")

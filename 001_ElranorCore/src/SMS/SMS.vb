@@ -22,13 +22,13 @@ Public Class SMS
     ''' Old API for two jawaly free sites.
     ''' </summary>
     ''' <remarks></remarks>
-    Public Const DefaultSmsSendApi As String = "http://www.enjazsms.com/api/sendsms.php?username=@username&password=@password&message=@message&numbers=@numbers&sender=@sender&unicode=E&return=XML"
+    Public Const DefaultSmsSendApi As String = "https://www.enjazsms.com/api/sendsms.php?username=@username&password=@password&message=@message&numbers=@numbers&sender=@sender&unicode=E&return=XML"
 
     ''' <summary>
     ''' Old API for two jawaly free sites.
     ''' </summary>
     ''' <remarks></remarks>
-    Public Const DefaultSmsBalance As String = "http://www.enjazsms.com/api/getbalance.php?username=@username&password=@password&return=string"
+    Public Const DefaultSmsBalance As String = "https://www.enjazsms.com/api/getbalance.php?username=@username&password=@password&return=string"
 
     Public UserName As String
     Public UserPass As String
@@ -189,28 +189,29 @@ Public Class SMS
                 End If
 
                 Dim request As HttpWebRequest = DirectCast(HttpWebRequest.Create(url), HttpWebRequest)
-                Dim response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
-                Dim reader As StreamReader
+                Using response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
+                    Dim reader As StreamReader
 
-                reader = New StreamReader(response.GetResponseStream())
+                    reader = New StreamReader(response.GetResponseStream())
 
-                If url.Contains("return=xml") AndAlso OutApiType = OutApiTypeEnum.FourJawalyDotNet Then
+                    If url.Contains("return=xml") AndAlso OutApiType = OutApiTypeEnum.FourJawalyDotNet Then
 
-                    Dim xmlDoc As XDocument
-                    xmlDoc = System.Xml.Linq.XDocument.Parse(reader.ReadToEnd.ToString)
-                    Dim Code As String = CType(xmlDoc.Element("SendSMS").Element("Code"), String)
+                        Dim xmlDoc As XDocument
+                        xmlDoc = System.Xml.Linq.XDocument.Parse(reader.ReadToEnd.ToString)
+                        Dim Code As String = CType(xmlDoc.Element("SendSMS").Element("Code"), String)
 
-                    If {"117", "118", "119"}.Contains(Code) Then
-                        SmsPoints = CType(xmlDoc.Element("SendSMS").Element("currentuserpoints"), String)
+                        If {"117", "118", "119"}.Contains(Code) Then
+                            SmsPoints = CType(xmlDoc.Element("SendSMS").Element("currentuserpoints"), String)
+                        Else
+                            SmsPoints = Code & " - " & xmlDoc.Element("SendSMS").Element("MessageIs").Value.ToString
+                        End If
                     Else
-                        SmsPoints = Code & " - " & xmlDoc.Element("SendSMS").Element("MessageIs").Value.ToString
+                        SmsPoints = reader.ReadToEnd.ToString
                     End If
-                Else
-                    SmsPoints = reader.ReadToEnd.ToString
-                End If
 
-                reader.Close()
-                response.Close()
+                    reader.Close()
+                    response.Close()
+                End Using
 
             End If
 

@@ -60,6 +60,7 @@ database_name = '" & Replace(DataBaseName, "'", "''") & "'", Nothing, Connection
                     ' A database with no registered version always gets the package.
                     Return NewVersion
                 End If
+                NewVersion.Dispose()
             End If
 
             Return Nothing

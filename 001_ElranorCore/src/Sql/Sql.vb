@@ -120,14 +120,15 @@ END
         ' without CustomCS run at server level until RefreshCS is called again.
         CS = "Server=" & ServerN & ServerAuthont & RowSetStr
 
-        Dim Conn As New SqlConnection(CS)
-        Conn.Open()
-        Dim cmd As New SqlCommand(sql, Conn)
-        cmd.CommandType = CommandType.Text
-        cmd.CommandTimeout = DefaultTimeOut
+        Using Conn As New SqlConnection(CS)
+            Conn.Open()
+            Dim cmd As New SqlCommand(sql, Conn)
+            cmd.CommandType = CommandType.Text
+            cmd.CommandTimeout = DefaultTimeOut
 
-        cmd.ExecuteNonQuery()
-        Conn.Close()
+            cmd.ExecuteNonQuery()
+            Conn.Close()
+        End Using
 
     End Sub
 
@@ -151,15 +152,17 @@ END
         CS = "Server=" & ServerN & ServerAuthont & RowSetStr
 
 
-        Dim Conn As New SqlConnection(CS)
-        Conn.Open()
-        Dim cmd As New SqlCommand(sql, Conn)
-        cmd.CommandType = CommandType.Text
-        cmd.CommandTimeout = DefaultTimeOut
-        cmd.Parameters.AddWithValue("@DBName", If(DBaseName, ""))
+        Dim result As Object
+        Using Conn As New SqlConnection(CS)
+            Conn.Open()
+            Dim cmd As New SqlCommand(sql, Conn)
+            cmd.CommandType = CommandType.Text
+            cmd.CommandTimeout = DefaultTimeOut
+            cmd.Parameters.AddWithValue("@DBName", If(DBaseName, ""))
 
-        Dim result = cmd.ExecuteScalar
-        Conn.Close()
+            result = cmd.ExecuteScalar
+            Conn.Close()
+        End Using
 
         ' db_id returns NULL for an unknown name, so no row comes back and ExecuteScalar gives
         ' Nothing.
@@ -214,24 +217,25 @@ END
         End If
 
         ' Create the connection:
-        Dim conn As New SqlConnection(Constring)
-        If conn.State = ConnectionState.Closed Then conn.Open()
+        Using conn As New SqlConnection(Constring)
+            If conn.State = ConnectionState.Closed Then conn.Open()
 
-        ' Create the command:
-        Dim cmd As New SqlCommand(SQLString, conn)
-        cmd.CommandType = CommandType.Text
-        cmd.CommandTimeout = DefaultTimeOut
+            ' Create the command:
+            Dim cmd As New SqlCommand(SQLString, conn)
+            cmd.CommandType = CommandType.Text
+            cmd.CommandTimeout = DefaultTimeOut
 
-        'Check if there is any Parameter in the sql string
-        If Par IsNot Nothing Then
-            cmd.GetSQLParamtersFromObjDic(Par)
-        End If
+            'Check if there is any Parameter in the sql string
+            If Par IsNot Nothing Then
+                cmd.GetSQLParamtersFromObjDic(Par)
+            End If
 
-        ' Retrieve the Results:
-        Dim result = cmd.ExecuteScalar
-        conn.Close()
+            ' Retrieve the Results:
+            Dim result = cmd.ExecuteScalar
+            conn.Close()
 
-        Return result
+            Return result
+        End Using
     End Function
 
     Public Function GetDataTable(SQLString As String, Optional ByVal par As Dictionary(Of String, Object) = Nothing, Optional CustomCS As String = "", Optional ByVal TimeOut As Nullable(Of Integer) = DefaultTimeOut, Optional TableName As String = Nothing) As DataTable
@@ -241,33 +245,34 @@ END
             Return Nothing
         End If
         ' Create the connection:
-        Dim conn As New SqlConnection(Constring)
-        If conn.State = ConnectionState.Closed Then conn.Open()
+        Using conn As New SqlConnection(Constring)
+            If conn.State = ConnectionState.Closed Then conn.Open()
 
-        ' Create The command
-        Dim cmd As New SqlCommand(SQLString, conn)
-        ' Nothing leaves the SqlCommand default of 30 seconds. GetObject always uses
-        ' DefaultTimeOut instead.
-        If TimeOut IsNot Nothing Then cmd.CommandTimeout = TimeOut
+            ' Create The command
+            Dim cmd As New SqlCommand(SQLString, conn)
+            ' Nothing leaves the SqlCommand default of 30 seconds. GetObject always uses
+            ' DefaultTimeOut instead.
+            If TimeOut IsNot Nothing Then cmd.CommandTimeout = TimeOut
 
-        'Check if there is any Parameter in the sql string
-        If par IsNot Nothing Then
-            cmd.GetSQLParamtersFromObjDic(par)
-        End If
+            'Check if there is any Parameter in the sql string
+            If par IsNot Nothing Then
+                cmd.GetSQLParamtersFromObjDic(par)
+            End If
 
-        'Retrieve Results :
-        Dim dt As DataTable
-        If TableName Is Nothing Then
-            dt = New DataTable
-        Else
-            dt = New DataTable(TableName)
-        End If
+            'Retrieve Results :
+            Dim dt As DataTable
+            If TableName Is Nothing Then
+                dt = New DataTable
+            Else
+                dt = New DataTable(TableName)
+            End If
 
-        ' The reader is fully loaded into the table before the connection is closed.
-        dt.Load(cmd.ExecuteReader())
+            ' The reader is fully loaded into the table before the connection is closed.
+            dt.Load(cmd.ExecuteReader())
 
-        conn.Close()
-        Return dt
+            conn.Close()
+            Return dt
+        End Using
     End Function
 
     ''' <summary>
@@ -281,23 +286,24 @@ END
             Return 0
         End If
         ' Create the connection:
-        Dim conn As New SqlConnection(Constring)
-        If conn.State = ConnectionState.Closed Then conn.Open()
+        Using conn As New SqlConnection(Constring)
+            If conn.State = ConnectionState.Closed Then conn.Open()
 
-        ' Create the command:
-        Dim cmd As New SqlCommand(SQLString, conn)
-        If TimeOut IsNot Nothing Then cmd.CommandTimeout = TimeOut
+            ' Create the command:
+            Dim cmd As New SqlCommand(SQLString, conn)
+            If TimeOut IsNot Nothing Then cmd.CommandTimeout = TimeOut
 
-        'Check if there is any Parameter in the sql string
-        If par IsNot Nothing Then
-            cmd.GetSQLParamtersFromObjDic(par)
-        End If
-        Dim ReturnValue As Int32
-        ' Execute the Command
-        ReturnValue = cmd.ExecuteNonQuery
+            'Check if there is any Parameter in the sql string
+            If par IsNot Nothing Then
+                cmd.GetSQLParamtersFromObjDic(par)
+            End If
+            Dim ReturnValue As Int32
+            ' Execute the Command
+            ReturnValue = cmd.ExecuteNonQuery
 
-        conn.Close()
-        Return ReturnValue
+            conn.Close()
+            Return ReturnValue
+        End Using
 
     End Function
 
@@ -308,29 +314,30 @@ END
             Exit Sub
         End If
         ' Create the connection:
-        Dim conn As New SqlConnection(Constring)
-        If conn.State = ConnectionState.Closed Then conn.Open()
+        Using conn As New SqlConnection(Constring)
+            If conn.State = ConnectionState.Closed Then conn.Open()
 
-        ' Create the command:
-        Dim cmd As New SqlCommand(SQLString, conn)
-        If TimeOut IsNot Nothing Then cmd.CommandTimeout = TimeOut
+            ' Create the command:
+            Dim cmd As New SqlCommand(SQLString, conn)
+            If TimeOut IsNot Nothing Then cmd.CommandTimeout = TimeOut
 
-        'Check if there is any Parameter in the sql string
-        If par IsNot Nothing Then
-            cmd.GetSQLParamtersFromObjDic(par)
-        End If
+            'Check if there is any Parameter in the sql string
+            If par IsNot Nothing Then
+                cmd.GetSQLParamtersFromObjDic(par)
+            End If
 
-        Dim da As New SqlDataAdapter(cmd)
+            Dim da As New SqlDataAdapter(cmd)
 
-        If NotClearBeforeFill = False Then
-            ' TableN must already exist in DataSet for the clear. With NotClearBeforeFill set,
-            ' fetched rows are added to the rows already there.
-            DataSet.Tables(TableN).Clear()
-        End If
+            If NotClearBeforeFill = False Then
+                ' TableN must already exist in DataSet for the clear. With NotClearBeforeFill set,
+                ' fetched rows are added to the rows already there.
+                DataSet.Tables(TableN).Clear()
+            End If
 
 
-        da.Fill(DataSet, TableN)
-        conn.Close()
+            da.Fill(DataSet, TableN)
+            conn.Close()
+        End Using
 
     End Sub
 
@@ -350,14 +357,14 @@ END
         End If
 
         Using testConnection As New SqlConnection(Constring)
-            Try
-                ' Only SqlException turns into False; any other exception from Open reaches the
-                ' caller.
-                testConnection.Open()
-                Return True
-            Catch ex As SqlException
-                Return False
-            End Try
+                Try
+                    ' Only SqlException turns into False; any other exception from Open reaches the
+                    ' caller.
+                    testConnection.Open()
+                    Return True
+                Catch ex As SqlException
+                    Return False
+                End Try
         End Using
 
     End Function
@@ -483,7 +490,7 @@ ORDER BY o.Name, c.Name
     Public Function ClearTableRecord(TblName As String, ColIDName As String, ColIDValue As Integer) As Boolean
 
         Dim ColumnsNull As New List(Of String)
-        For Each dbcol As DataRow In GetDBColumns(TblName).Rows
+        For Each dbcol As DataRow In If(GetDBColumns(TblName), New DataTable).Rows
 
             ' Field names compare case-sensitively under the default Option Compare Binary, so
             ' ColIDName must match the stored case or the key column is set to NULL too.
@@ -563,7 +570,7 @@ ORDER BY
             par = New Dictionary(Of String, Object)
             par.Add("@TableName", TableName)
         End If
-        Dim dt = GetDataTable(sql, par)
+        Dim dt = If(GetDataTable(sql, par), New DataTable)
         Dim Result As New List(Of TableInfo)
         ' Only the name, row count and total sizes are copied; schema and used/unused figures are
         ' dropped.

@@ -46,7 +46,7 @@ Public Class SqlCSDialog
             ''table holds all enumerated servers
             Dim table As DataTable = instance.GetDataSources()
             For Each row In table.Rows
-                CBServerName.Items.Add(row.Item(0).ToString & "\" & row.Item(1).ToString)
+                CBServerName.Items.Add(row.Item(0).ToString & If(row.Item(1).ToString = "", "", "\" & row.Item(1).ToString))
             Next
 
         Catch ex As Exception

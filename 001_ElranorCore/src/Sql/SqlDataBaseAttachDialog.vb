@@ -21,8 +21,8 @@ Public Class SqlDataBaseAttachDialog
             ins = SqlDataSourceEnumerator.Instance
             dt1 = ins.GetDataSources
             For Each dr In dt1.Rows
-                ' For a default instance, column 1 is empty, so the entry ends with a backslash.
-                CBServerName.Items.Add(dr.Item(0).ToString() + "\" + dr.Item(1).ToString)
+                ' For a default instance, column 1 is empty, so the entry is the server name alone.
+                CBServerName.Items.Add(dr.Item(0).ToString() + If(dr.Item(1).ToString = "", "", "\" + dr.Item(1).ToString))
             Next
         Catch ex As Exception
             MsgBox(ex.ToString)
@@ -69,6 +69,7 @@ Public Class SqlDataBaseAttachDialog
             con.Close()
             MsgBox("Data Base Has Been Attached successfully")
         Catch ex As Exception
+            If con IsNot Nothing Then con.Close()
             MsgBox("Faild " + vbCrLf + vbCrLf + ex.ToString)
         End Try
 
@@ -76,7 +77,8 @@ Public Class SqlDataBaseAttachDialog
 
     Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
 
-        TestSqlConnection(GetCS(False))
+        ' The database does not exist on the server until it is attached, so the test leaves it out.
+        TestSqlConnection(GetCS(True))
 
     End Sub
 
