@@ -120,9 +120,9 @@ Public Class Main
             Dim timeoutMilliseconds As TimeSpan
             timeoutMilliseconds = TimeSpan.FromMinutes(10)
             scTest.Start()
-            ' There is no timeout, so the form blocks here until the service reaches Running; any
-            ' failure is shown in full in a message box.
-            scTest.WaitForStatus(ServiceControllerStatus.Running)
+            ' The form blocks here until the service reaches Running or the timeout passes; any
+            ' failure, the timeout included, is shown in full in a message box.
+            scTest.WaitForStatus(ServiceControllerStatus.Running, timeoutMilliseconds)
             RefreshStatu()
         Catch ex As Exception
             MsgBox(ex.ToString)
@@ -143,7 +143,7 @@ Public Class Main
             Dim timeoutMilliseconds As TimeSpan
             timeoutMilliseconds = TimeSpan.FromMinutes(10)
             scTest.Stop()
-            scTest.WaitForStatus(ServiceControllerStatus.Stopped)
+            scTest.WaitForStatus(ServiceControllerStatus.Stopped, timeoutMilliseconds)
             RefreshStatu()
 
         Catch ex As Exception
@@ -163,9 +163,9 @@ Public Class Main
             ' Start is only valid once the service is fully stopped, so the wait must come between
             ' Stop and Start.
             scTest.Stop()
-            scTest.WaitForStatus(ServiceControllerStatus.Stopped)
+            scTest.WaitForStatus(ServiceControllerStatus.Stopped, timeoutMilliseconds)
             scTest.Start()
-            scTest.WaitForStatus(ServiceControllerStatus.Running)
+            scTest.WaitForStatus(ServiceControllerStatus.Running, timeoutMilliseconds)
             RefreshStatu()
 
         Catch ex As Exception
