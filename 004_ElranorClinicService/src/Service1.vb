@@ -109,8 +109,10 @@ Public Class Service1
             End Try
         End If
         ' The timer is re-armed even when settings failed to load, so LoadSettings is retried
-        ' every interval until it succeeds.
-        IntervalTimer.Change(CInt(tsInterval.TotalMilliseconds), Threading.Timeout.Infinite)
+        ' every interval until it succeeds; after OnStop has disposed it, it is left alone.
+        SyncLock lockobj
+            If IntervalTimer IsNot Nothing Then IntervalTimer.Change(CInt(tsInterval.TotalMilliseconds), Threading.Timeout.Infinite)
+        End SyncLock
     End Sub
 
     Private Sub TorladorTimer_Elapsed(ByVal state As Object)
@@ -136,8 +138,10 @@ Public Class Service1
         Next
         isTorladorTimerBusy = False
         ' Re-armed only after all four uploads finish, so the next run starts one full interval
-        ' after this one ends.
-        TorladorTimer.Change(torladorTimerInterval, -1)
+        ' after this one ends; not after OnStop has disposed it.
+        SyncLock lockobj
+            If TorladorTimer IsNot Nothing Then TorladorTimer.Change(torladorTimerInterval, -1)
+        End SyncLock
     End Sub
     Public Sub New()
         InitializeComponent()
@@ -163,15 +167,17 @@ Public Class Service1
 
             ' Timers are stopped before disposal so no new callback is queued while the service
             ' shuts down.
-            IntervalTimer.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
-            IntervalTimer.Dispose()
-            IntervalTimer = Nothing
-            If TorladorTimer IsNot Nothing Then
-                TorladorTimer.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
-                TorladorTimer.Dispose()
-                TorladorTimer = Nothing
+            SyncLock lockobj
+                IntervalTimer.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
+                IntervalTimer.Dispose()
+                IntervalTimer = Nothing
+                If TorladorTimer IsNot Nothing Then
+                    TorladorTimer.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
+                    TorladorTimer.Dispose()
+                    TorladorTimer = Nothing
 
-            End If
+                End If
+            End SyncLock
 
             Application.ExitThread()
         Catch ex As Exception

@@ -45,6 +45,23 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub S11_TicksThatOutlastTheStopEndWithoutReArmingTheTimers()
+        WriteSettings("SetShopSetting_Torlador_AutoUploadEnb=True")
+        Dim Service As New Service1
+        Dim Busy = GetType(Service1).GetField("isTorladorTimerBusy", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim Run = Sub(Name As String, Args As Object()) GetType(Service1).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Service, Args)
+        ' The upload that the settings start at once finds the flag set and leaves its timer alone.
+        Busy.SetValue(Service, True)
+        Service.LoadSettings()
+        Run("OnStart", {New String() {}})
+        Threading.Thread.Sleep(500)
+        Run("OnStop", {})
+        Busy.SetValue(Service, False)
+        Run("TorladorTimer_Elapsed", {Nothing})
+        Run("IntervalTimer_Elapsed", {Nothing})
+    End Sub
+
+    <Fact>
     Public Sub S2_WizardMarksAMissedAppointmentAbsentAndCopiesItToTomorrow()
         ResetAppointments()
         Exec("insert into Appointments (Subject, StartDate, EndDate, AllDay, LabelName, CustPhone) values ('S2', @p0, @p1, 0, 'Unconfirmed', '0500000200')", Now.AddHours(-3), Now.AddHours(-2))
