@@ -137,11 +137,11 @@ namespace Torlador
         }
 
         /// <summary>
-        /// Unlike the other calls, this neither applies the TLS setting nor maps errors, so it runs
-        /// with whatever protocol the process already has.
+        /// Unlike the other calls, this does not map errors; every failure is thrown to the caller.
         /// </summary>
         public List<DrugInfo> GetDrugList()
         {
+            CheckSSLKind();
             var res = DrugListService.getDrugList(new drugListServiceRequest
             {
                 DRUGSTATUS = "-1"

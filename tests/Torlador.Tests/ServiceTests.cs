@@ -83,6 +83,16 @@ public class ServiceTests
     }
 
     [Fact]
+    public void DrugListAppliesTheTlsKindOnAFirstCall()
+    {
+        // A domain of its own, whose process-wide protocol is TLS 1.0 and has made no call yet; the stand-in refuses TLS 1.0.
+        var domain = AppDomain.CreateDomain("OlderTls", null, AppDomain.CurrentDomain.SetupInformation);
+        var probe = (DrugListProbe)domain.CreateInstanceAndUnwrap(typeof(DrugListProbe).Assembly.FullName, typeof(DrugListProbe).FullName);
+        Assert.Equal(service.GetDrugList().Count, probe.Count());
+        AppDomain.Unload(domain);
+    }
+
+    [Fact]
     public void WrongPasswordIsThrownNotMapped()
     {
         var wrong = new Service(3072, "6281100000017ph1", "wrong");
@@ -111,5 +121,14 @@ public class ServiceTests
         var again = service.Accept(new[] { new Torlador.AcceptService.product { GTIN = p0.GTIN, SN = p0.SN, BN = p0.BN, XD = p0.XD, XDSpecified = true } });
         Assert.Equal("10210", again.Item1.PRODUCTLIST.Single().RC);
         Assert.Equal("11819", service.AcceptDispatch("39999999999").Item2.Code);
+    }
+}
+
+public class DrugListProbe : MarshalByRefObject
+{
+    public int Count()
+    {
+        System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls;
+        return new Service(3072, "6281100000017ph1", "Pharm#1").GetDrugList().Count;
     }
 }
