@@ -46,7 +46,8 @@ namespace Elranor.Clinic.Core.Services
             parms.Add("@LabelName", aNotAttendName);
 
             // An appointment is relabelled only when its label type is UnConv or Conv, it started
-            // within the last day, more than @Hours have passed since its start, and the seven
+            // within the last day (one more day for each full 24 of @Hours, so that 24 hours or
+            // more still leave a window), more than @Hours have passed since its start, and the seven
             // counts of visits, events, invoices, payments, prescriptions, waiting entries and
             // reports for the same doctor and patient between StartDate and StartDate plus @Hours
             // add up to zero. For example, with 12 hours an appointment at 08:00 is checked only
@@ -122,7 +123,7 @@ Where UniqueID in (
 		Where 
 
 		(AppType.Type in ('UnConv','Conv')) 
-		and (StartDate between DATEADD(DAY,-1, GetDate()) and GetDate())
+		and (StartDate between DATEADD(DAY,-1 - @Hours / 24, GetDate()) and GetDate())
 		and GetDate() > DATEADD(Hour,@Hours, StartDate)
 
 		) as Temp
