@@ -7,20 +7,8 @@ mkdir -p "$D/.state"
 [ "$1" = "--reset" ] && rm -f "$D/.state/points.json"
 if curl -s -o /dev/null --noproxy '*' http://127.0.0.1:8080/; then echo "internet stand-in already running on 127.0.0.1:8080"; else
   dotnet build -c Release -v q -nologo "$D/Internet.csproj" > "$D/.state/build.log" 2>&1 || { cat "$D/.state/build.log"; exit 1; }
-  # The gateway's certificate for its HTTPS address, made once and trusted for Mono as the Torlador stand-in's is.
-  if [ ! -f "$D/.state/gateway.pem" ]; then
-    openssl req -x509 -newkey rsa:2048 -nodes -days 825 -subj "/CN=www.enjazsms.com" -addext "subjectAltName=DNS:www.enjazsms.com" \
-      -addext "basicConstraints=critical,CA:TRUE" -keyout "$D/.state/gateway.key" -out "$D/.state/gateway.pem" 2>/dev/null
-  fi
-  if [ "$(id -u)" = 0 ]; then
-    if ! cmp -s "$D/.state/gateway.pem" /usr/local/share/ca-certificates/sms-gateway-stand-in.crt; then
-      cp "$D/.state/gateway.pem" /usr/local/share/ca-certificates/sms-gateway-stand-in.crt
-      update-ca-certificates >/dev/null 2>&1
-      cert-sync /etc/ssl/certs/ca-certificates.crt >/dev/null
-    fi
-  else
-    cert-sync --user "$D/.state/gateway.pem" >/dev/null
-  fi
+  # The gateway's certificate for its HTTPS address, trusted for Mono as the Torlador stand-in's is.
+  bash "$D/../local-cert.sh" "$D/.state/gateway.pem" "$D/.state/gateway.key" www.enjazsms.com DNS:www.enjazsms.com sms-gateway-stand-in
   cd "$D"; nohup dotnet bin/Release/net10.0/Internet.dll .state/gateway.pem .state/gateway.key > .state/internet.log 2>&1 &
   echo $! > .state/pid
   for i in $(seq 60); do curl -s -o /dev/null --noproxy '*' http://127.0.0.1:8080/ && break; sleep 0.5; done
