@@ -11,6 +11,6 @@ Public Module Constats
     ''' <summary>'dd MMMM, yyyy'
     ''' Define How Long Date format will be displayed in Kiozk
     ''' </summary>  
-    Public LhortDataF = "dd MMMM, yyyy"
+    Public LongDataF = "dd MMMM, yyyy"
 
 End Module

@@ -7,8 +7,8 @@ Imports System.Net.NetworkInformation
 Public Module Method
     Private ImageExtensions As String() = {".PNG", ".JPG", ".JPEG", ".BMP", ".GIF"}
     Private SoundExtensions As String() = {".WAV", ".MID", ".MIDI", ".WMA", ".MP3", ".OGG", ".RMA"}
-    Private VedioExtensions As String() = {".AVI", ".MP4", ".DIVX", ".WMV"}
-    Public AllFilesExtensions As String() = ImageExtensions.Concat(SoundExtensions).ToArray.Concat(VedioExtensions).ToArray
+    Private VideoExtensions As String() = {".AVI", ".MP4", ".DIVX", ".WMV"}
+    Public AllFilesExtensions As String() = ImageExtensions.Concat(SoundExtensions).Concat(VideoExtensions).ToArray
 
 #Region "Serialization"
     Public Function CreateXMLFromObject(ByVal YourClassObject As Object) As String
@@ -90,23 +90,23 @@ Public Module Method
         Video
         Image
     End Enum
-    Public Function IsMediaFile(ByVal path__1 As String, Optional ByVal Type As IsMediaFileType = IsMediaFileType.All) As Boolean
+    Public Function IsMediaFile(ByVal FilePath As String, Optional ByVal Type As IsMediaFileType = IsMediaFileType.All) As Boolean
         Dim index As Integer = -1
         Select Case Type
             Case IsMediaFileType.All
 
                 ' The path extension is upper-cased to match the lists. A path without an
                 ' extension matches none of them.
-                index = System.Array.IndexOf(ImageExtensions.Concat(SoundExtensions).ToArray.Concat(VedioExtensions).ToArray, System.IO.Path.GetExtension(path__1).ToUpperInvariant())
+                index = System.Array.IndexOf(ImageExtensions.Concat(SoundExtensions).Concat(VideoExtensions).ToArray, System.IO.Path.GetExtension(FilePath).ToUpperInvariant())
             Case IsMediaFileType.Image
 
-                index = System.Array.IndexOf(ImageExtensions, System.IO.Path.GetExtension(path__1).ToUpperInvariant())
+                index = System.Array.IndexOf(ImageExtensions, System.IO.Path.GetExtension(FilePath).ToUpperInvariant())
             Case IsMediaFileType.Sound
 
-                index = System.Array.IndexOf(SoundExtensions, System.IO.Path.GetExtension(path__1).ToUpperInvariant())
+                index = System.Array.IndexOf(SoundExtensions, System.IO.Path.GetExtension(FilePath).ToUpperInvariant())
             Case IsMediaFileType.Video
 
-                index = System.Array.IndexOf(VedioExtensions, System.IO.Path.GetExtension(path__1).ToUpperInvariant())
+                index = System.Array.IndexOf(VideoExtensions, System.IO.Path.GetExtension(FilePath).ToUpperInvariant())
         End Select
 
         Return (-1 <> index)
@@ -239,7 +239,7 @@ Public Module Method
 
                     ' A leading zero is dropped before the city code is prefixed, so "0912345"
                     ' with code "21" becomes "21912345". The result is written back through ByRef.
-                    TargetNumber = LocalCityCode & If(TargetNumber.StartsWith("0") AndAlso TargetNumber.ToString()(1) <> "", TargetNumber.Substring(1), TargetNumber)
+                    TargetNumber = LocalCityCode & If(TargetNumber.StartsWith("0") AndAlso TargetNumber(1) <> "", TargetNumber.Substring(1), TargetNumber)
                 End If
                 Return True
             End If
@@ -248,7 +248,7 @@ Public Module Method
             If SizeN = CType(LocalNumberRang, Double) Then
                 If AddCityCode AndAlso LocalCityCode <> "" Then
 
-                    TargetNumber = LocalCityCode & If(TargetNumber.StartsWith("0") AndAlso TargetNumber.ToString()(1) <> "", TargetNumber.Substring(1), TargetNumber)
+                    TargetNumber = LocalCityCode & If(TargetNumber.StartsWith("0") AndAlso TargetNumber(1) <> "", TargetNumber.Substring(1), TargetNumber)
                 End If
                 Return True
             End If

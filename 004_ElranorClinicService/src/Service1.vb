@@ -202,7 +202,7 @@ Public Class Service1
                 ' columns, and rows with any of them null are skipped.
                 Dim SetOwnerSms_TimesEnabled As String = JS.Core.Global.Storage.GetObject("select value from [values] where Name = 'SetOwnerSms_TimesEnabled'", Nothing)
                 Method.FillDataSetFromString(SmsOwnerSmsTimesDT, SetOwnerSms_TimesEnabled)
-                Dim CultureInfo = Method.GetCultureThread("en", True, Constats.ShortDataF, Constats.LhortDataF)
+                Dim CultureInfo = Method.GetCultureThread("en", True, Constats.ShortDataF, Constats.LongDataF)
                 Threading.Thread.CurrentThread.CurrentCulture = CultureInfo
                 Threading.Thread.CurrentThread.CurrentUICulture = CultureInfo
                 LoadedThreadInfo = CultureInfo

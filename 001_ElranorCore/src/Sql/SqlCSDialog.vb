@@ -8,8 +8,7 @@ Public Class SqlCSDialog
     Dim Reader As SqlDataReader
     Public AppName As String = ""
     Dim LocalSettingClass As Elranor.Core.LocalSetting.LocalSetting
-    Dim lastAppname As String = ""
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SqlCSDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Each control's current value is passed as the default, so the designer values apply when
         ' a key was never saved.
         CBServerName.Text = LocalSettingClass.AppLSettingsGet("ServerName", CBServerName.Text)
@@ -25,16 +24,16 @@ Public Class SqlCSDialog
     ''' A settings object passed in is used as it is and not reloaded; only one created here is
     ''' loaded.
     ''' </summary>
-    Public Sub New(ByVal AppNamee As String, Optional ByVal LocalSetting As Elranor.Core.LocalSetting.LocalSetting = Nothing)
+    Public Sub New(ByVal AppName As String, Optional ByVal LocalSetting As Elranor.Core.LocalSetting.LocalSetting = Nothing)
         MyBase.New()
         InitializeComponent()
         If LocalSetting Is Nothing Then
-            LocalSettingClass = New Elranor.Core.LocalSetting.LocalSetting(AppNamee, "", False)
+            LocalSettingClass = New Elranor.Core.LocalSetting.LocalSetting(AppName, "", False)
             LocalSettingClass.LoadLocalSetting()
         Else
             LocalSettingClass = LocalSetting
         End If
-        AppName = AppNamee
+        Me.AppName = AppName
     End Sub
 
     Sub connectionForServerInstanceName()
@@ -215,7 +214,6 @@ Public Class SqlCSDialog
     ''' </summary>
     Function GetCS() As String
         Dim Builder As New SqlConnectionStringBuilder()
-        Dim Finall As String = ""
 
         Builder.DataSource = CBServerName.Text
 
@@ -238,10 +236,7 @@ Public Class SqlCSDialog
 
         Builder.MultipleActiveResultSets = True
 
-        Finall = Builder.ConnectionString
-
-
-        Return Finall
+        Return Builder.ConnectionString
 
 
     End Function

@@ -9,7 +9,6 @@ Public Class SqlDataBaseAttachDialog
     Dim cmd As SqlCommand
     Dim Reader As SqlDataReader
     Public ServiceName As String = ""
-    Dim lastAppname As String = ""
     Sub connectionForServerInstanceName()
 
         Try
@@ -140,12 +139,11 @@ Public Class SqlDataBaseAttachDialog
     ''' </summary>
     Public Function GetCS(Optional WithoutDataBase As Boolean = False) As String
 
-        Dim CS As String = ""
+        Dim DBString As String = ""
         Dim SqlID As String = ";User Id=" + TxtSqlUserName.Text + ";" + "Password=" + TxtSqlPassWord.Text
         Dim WinID As String = ";Integrated Security=True"
         Dim AuthenticationStr As String = ""
-        Dim SendingPack As String = ";MultipleActiveResultSets=true"
-        Dim FinalConStr As String = ""
+        Dim RowSetStr As String = ";MultipleActiveResultSets=true"
 
         If CBSqlLoginMode.Checked = True Then
             AuthenticationStr = SqlID
@@ -154,12 +152,10 @@ Public Class SqlDataBaseAttachDialog
         End If
 
         If WithoutDataBase = False Then
-            CS = ";Database=" + CBDataBaseName.Text
+            DBString = ";Database=" + CBDataBaseName.Text
         End If
 
-        FinalConStr = "Server=" + CBServerName.Text + AuthenticationStr + CS + SendingPack
-
-        Return FinalConStr
+        Return "Server=" + CBServerName.Text + AuthenticationStr + DBString + RowSetStr
 
     End Function
 
