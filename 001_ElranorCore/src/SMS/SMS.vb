@@ -163,7 +163,7 @@ Public Class SMS
 
         End Try
         Try
-            ServicePointManager.SecurityProtocol = CType(16368, SecurityProtocolType)
+            ServicePointManager.SecurityProtocol = SecurityProtocolType.Ssl3 Or SecurityProtocolType.Tls Or SecurityProtocolType.Tls11 Or SecurityProtocolType.Tls12 Or SecurityProtocolType.Tls13
         Catch ex As Exception
         End Try
 
@@ -197,16 +197,16 @@ Public Class SMS
                     If url.Contains("return=xml") AndAlso OutApiType = OutApiTypeEnum.FourJawalyDotNet Then
 
                         Dim xmlDoc As XDocument
-                        xmlDoc = System.Xml.Linq.XDocument.Parse(reader.ReadToEnd.ToString)
+                        xmlDoc = System.Xml.Linq.XDocument.Parse(reader.ReadToEnd)
                         Dim Code As String = CType(xmlDoc.Element("SendSMS").Element("Code"), String)
 
                         If {"117", "118", "119"}.Contains(Code) Then
                             SmsPoints = CType(xmlDoc.Element("SendSMS").Element("currentuserpoints"), String)
                         Else
-                            SmsPoints = Code & " - " & xmlDoc.Element("SendSMS").Element("MessageIs").Value.ToString
+                            SmsPoints = Code & " - " & xmlDoc.Element("SendSMS").Element("MessageIs").Value
                         End If
                     Else
-                        SmsPoints = reader.ReadToEnd.ToString
+                        SmsPoints = reader.ReadToEnd
                     End If
 
                     reader.Close()

@@ -380,7 +380,6 @@ END
 
         If dr IsNot Nothing Then
             For Each dRow As DataRow In dr.Rows
-                Dim Processid As Integer = 0
                 If Not IsDBNull(dRow(0)) Then
                     SetData("Kill " & dRow(0) & " ;")
                 End If
@@ -435,7 +434,7 @@ END
                 End If
                 cmd.Parameters.Add(kvp.Key, SqlDbType.DateTime).Value = NewValue
             Else
-                cmd.Parameters.AddWithValue(kvp.Key.ToString, NewValue)
+                cmd.Parameters.AddWithValue(kvp.Key, NewValue)
             End If
 
         Next
