@@ -38,7 +38,7 @@ Public Class Main
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         RaiseEvent FrmAbout(Me, EventArgs.Empty)
     End Sub
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnInstall.Click
+    Private Sub BtnInstall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnInstall.Click
         ' The service executable is expected next to this application and named after the service.
         Dim Service As String = Application.StartupPath & "\" & ServiceName & ".exe"
         If IO.File.Exists(Service) Then
@@ -52,7 +52,7 @@ Public Class Main
         RefreshStatu()
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnUnInstall.Click
+    Private Sub BtnUnInstall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnUnInstall.Click
         Dim Service As String = Application.StartupPath & "\" & ServiceName & ".exe"
         If IO.File.Exists(Service) Then
             Dim stm As String = "C:\WINDOWS\Microsoft.NET\Framework\v4.0.30319\installutil /u """ + Service & """"
@@ -111,18 +111,18 @@ Public Class Main
 
         End If
     End Sub
-    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnStart.Click
+    Private Sub BtnStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnStart.Click
         Try
             Dim scTest As ServiceController
             ' the name of the service
             scTest = New ServiceController(ServiceName)
 
-            Dim timeoutMilliseconds As TimeSpan
-            timeoutMilliseconds = TimeSpan.FromMinutes(10)
+            Dim timeout As TimeSpan
+            timeout = TimeSpan.FromMinutes(10)
             scTest.Start()
             ' The form blocks here until the service reaches Running or the timeout passes; any
             ' failure, the timeout included, is shown in full in a message box.
-            scTest.WaitForStatus(ServiceControllerStatus.Running, timeoutMilliseconds)
+            scTest.WaitForStatus(ServiceControllerStatus.Running, timeout)
             RefreshStatu()
         Catch ex As Exception
             MsgBox(ex.ToString)
@@ -133,17 +133,17 @@ Public Class Main
         ' installed.
         Return ServiceController.GetServices().Any(Function(sc) sc.ServiceName.Equals(nameToFind))
     End Function
-    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnStop.Click
+    Private Sub BtnStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnStop.Click
         Try
             Dim scTest As ServiceController
             ' the name of the service
             scTest = New ServiceController(ServiceName)
 
 
-            Dim timeoutMilliseconds As TimeSpan
-            timeoutMilliseconds = TimeSpan.FromMinutes(10)
+            Dim timeout As TimeSpan
+            timeout = TimeSpan.FromMinutes(10)
             scTest.Stop()
-            scTest.WaitForStatus(ServiceControllerStatus.Stopped, timeoutMilliseconds)
+            scTest.WaitForStatus(ServiceControllerStatus.Stopped, timeout)
             RefreshStatu()
 
         Catch ex As Exception
@@ -151,21 +151,21 @@ Public Class Main
         End Try
     End Sub
 
-    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnREstart.Click
+    Private Sub BtnREstart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnREstart.Click
         Try
             Dim scTest As ServiceController
             ' the name of the service
             scTest = New ServiceController(ServiceName)
 
 
-            Dim timeoutMilliseconds As TimeSpan
-            timeoutMilliseconds = TimeSpan.FromMinutes(10)
+            Dim timeout As TimeSpan
+            timeout = TimeSpan.FromMinutes(10)
             ' Start is only valid once the service is fully stopped, so the wait must come between
             ' Stop and Start.
             scTest.Stop()
-            scTest.WaitForStatus(ServiceControllerStatus.Stopped, timeoutMilliseconds)
+            scTest.WaitForStatus(ServiceControllerStatus.Stopped, timeout)
             scTest.Start()
-            scTest.WaitForStatus(ServiceControllerStatus.Running, timeoutMilliseconds)
+            scTest.WaitForStatus(ServiceControllerStatus.Running, timeout)
             RefreshStatu()
 
         Catch ex As Exception
