@@ -22,12 +22,12 @@ namespace Elranor.Clinic.Core.Services
             bool isAutoNotAttendEnb = false;
             // Used only when the AutoNotAttendHours setting is absent; a stored value replaces it.
             int aHours = 12;
-            var SettingDictionary = JS.Core.Global.Sl.Get<ClinicSetting>();
-            if (SettingDictionary.SettingDictionary.ContainsKey("SetAppointmentDialog_AutoNotAttendEnb"))
-                isAutoNotAttendEnb = Convert.ToBoolean(SettingDictionary.SettingDictionary["SetAppointmentDialog_AutoNotAttendEnb"]);
+            var setting = JS.Core.Global.Sl.Get<ClinicSetting>();
+            if (setting.SettingDictionary.ContainsKey("SetAppointmentDialog_AutoNotAttendEnb"))
+                isAutoNotAttendEnb = Convert.ToBoolean(setting.SettingDictionary["SetAppointmentDialog_AutoNotAttendEnb"]);
 
-            if (SettingDictionary.SettingDictionary.ContainsKey("SetAppointmentDialog_AutoNotAttendHours"))
-                aHours = Convert.ToInt32(SettingDictionary.SettingDictionary["SetAppointmentDialog_AutoNotAttendHours"]);
+            if (setting.SettingDictionary.ContainsKey("SetAppointmentDialog_AutoNotAttendHours"))
+                aHours = Convert.ToInt32(setting.SettingDictionary["SetAppointmentDialog_AutoNotAttendHours"]);
 
 
             // Zero hours would make the grace window empty, so it is treated the same as disabled.
@@ -131,10 +131,7 @@ Where UniqueID in (
 	Where Temp.ActionCount = 0
 )
 ";
-            int ret = JS.Core.Global.Storage.Update(UpdateSqlString, parms);
-
-
-            return ret;
+            return JS.Core.Global.Storage.Update(UpdateSqlString, parms);
         }
     }
 }

@@ -67,7 +67,7 @@ namespace Elranor.Clinic.Core.Services
                 string aDrTxt = DefaultTxt.Substring(startIndex, EndIndex - startIndex);
                 aDrTxt = aDrTxt.Replace("*", "");
 
-                StrTxt = StrTxt.Replace(aDrTxt, GetDrsSignalLineTxt(parms, DefaultTxt, aDrTxt));
+                StrTxt = StrTxt.Replace(aDrTxt, GetDrsSingleLineTxt(parms, DefaultTxt, aDrTxt));
                 // Asterisks are removed only after the replacement, so the line found between them
                 // still matches.
                 StrTxt = StrTxt.Replace("*", "");
@@ -179,7 +179,7 @@ namespace Elranor.Clinic.Core.Services
         /// Builds one copy of aDrLineTxt per doctor that has any data among the requested columns;
         /// returns empty when the template has no cc code or no asterisk, or the line is empty.
         /// </summary>
-        internal string GetDrsSignalLineTxt(System.Collections.Generic.Dictionary<string, object> parms, string DefaultTxt, string aDrLineTxt)
+        internal string GetDrsSingleLineTxt(System.Collections.Generic.Dictionary<string, object> parms, string DefaultTxt, string aDrLineTxt)
         {
 
             if (!(DefaultTxt.Contains("cc") && DefaultTxt.Contains("*"))) return "";
@@ -370,7 +370,6 @@ From drs");
             foreach (KeyValuePair<int, DrsInfo> DrInfo in DrsDic)
             {
                 DrsInfo tmpDrInfo = DrInfo.Value;
-                int DrID = DrInfo.Key;
                 string tmpDrTxt = BaseLine;
 
                 // Replacement follows this order, so a code is replaced only if it is not part of
