@@ -7,7 +7,7 @@ Public Class Service1
     Inherits System.ServiceProcess.ServiceBase
 
     Private LoadedSettings As Boolean = False
-    Dim AppointmentRemiderSms As AppointmentRemiderSms
+    Dim AppointmentReminderSms As AppointmentReminderSms
     Private IntervalTimer As Threading.Timer
     Dim torladorConnector As ElranorTorlador.TorladorConnector
     Private TorladorTimer As Threading.Timer
@@ -42,7 +42,7 @@ Public Class Service1
                 Threading.Thread.CurrentThread.CurrentUICulture = LoadedThreadInfo
 
 
-                AppowintmentsChangingWizard.StartWork()
+                AppointmentsChangingWizard.StartWork()
                 ' Runs on ticks 1, 3, 6, 9…; with the 5-minute gap that is about every 15 minutes
                 ' after the first.
                 If TimerRaisedTimes = 1 OrElse TimerRaisedTimes Mod 3 = 0 Then
@@ -52,7 +52,7 @@ Public Class Service1
                 ' Without a connection every sending and sync step is skipped, but table archiving
                 ' below still runs.
                 If Method.CheckForInternetConnection Then
-                    AppointmentRemiderSms.SendSms()
+                    AppointmentReminderSms.SendSms()
                     ' Each step has its own Try, so one failure is logged and the following steps
                     ' still run.
                     Try
@@ -124,10 +124,10 @@ Public Class Service1
 
         ' The four types are uploaded in this order. A failure in one is logged and the rest are
         ' still tried.
-        For Each torladorOpertionType As ElranorTorlador.TorladorOpreationTypeEnum In {ElranorTorlador.TorladorOpreationTypeEnum.Purchase, ElranorTorlador.TorladorOpreationTypeEnum.PurchaseReturn, ElranorTorlador.TorladorOpreationTypeEnum.Sale, ElranorTorlador.TorladorOpreationTypeEnum.SaleReturn}
+        For Each torladorOperationType As ElranorTorlador.TorladorOperationTypeEnum In {ElranorTorlador.TorladorOperationTypeEnum.Purchase, ElranorTorlador.TorladorOperationTypeEnum.PurchaseReturn, ElranorTorlador.TorladorOperationTypeEnum.Sale, ElranorTorlador.TorladorOperationTypeEnum.SaleReturn}
             Try
-                Dim rsdoption_P As New ElranorTorlador.TorladorOpreationOptions With {.Type = torladorOpertionType, .Password = Torlador_Password, .UserName = Torlador_UserName, .TakeCredentialFromStore = Torlador_UserNamePasswordFromStore}
-                torladorConnector.UploadOpreationList(rsdoption_P, False)
+                Dim rsdoption_P As New ElranorTorlador.TorladorOperationOptions With {.Type = torladorOperationType, .Password = Torlador_Password, .UserName = Torlador_UserName, .TakeCredentialFromStore = Torlador_UserNamePasswordFromStore}
+                torladorConnector.UploadOperationList(rsdoption_P, False)
 
             Catch ex As Exception
                 Dim errMessage As String = "خطا رفع البيانات على سيرفرات رصد"
@@ -193,8 +193,8 @@ Public Class Service1
             If Not LoadedSettings Then
 
                 RefreshAppSettings()
-                AppointmentRemiderSms = New AppointmentRemiderSms
-                AppowintmentsChangingWizard.RefreshSettings()
+                AppointmentReminderSms = New AppointmentReminderSms
+                AppointmentsChangingWizard.RefreshSettings()
 
                 OwnerSmsEnabled = False
                 ElranorAppLS.TryGetValue("SetOwnerSms_Enb", OwnerSmsEnabled)

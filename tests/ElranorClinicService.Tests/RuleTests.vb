@@ -23,7 +23,7 @@ Public Class RuleTests
         Exec("insert into Appointments (Subject, StartDate, EndDate, AllDay, CustReminderSmsEnab, CustPhone, confirmedBit) values
 ('A', @p0, @p0, 0, 0, '0500000211', NULL), ('B', @p0, @p0, 0, 0, '0500000212', 1), ('C', @p1, @p1, 0, 0, '0500000213', 0), ('D', @p0, @p0, 1, 0, '0500000214', NULL)", Now.AddHours(2), Now.AddHours(30))
         LoadService()
-        Dim Reminder As New AppointmentRemiderSms
+        Dim Reminder As New AppointmentReminderSms
         Reminder.SendSms()
         Reminder.SendSms()
         Dim R = Rows("select a.Subject, s.Code from sms s join Appointments a on a.UniqueID = s.SmsAppID order by a.Subject")
@@ -35,9 +35,9 @@ Public Class RuleTests
         ResetAppointments()
         Exec("insert into Appointments (Subject, StartDate, EndDate, AllDay, LabelName, AutoMoveCount) values ('Moved', @p0, @p0, 1, 'Absent', 1), ('Capped', @p0, @p0, 1, 'Absent', 3)", Today.AddDays(-1))
         LoadService()
-        AppowintmentsChangingWizard.StartWork()
+        AppointmentsChangingWizard.StartWork()
         Exec("insert into Appointments (Subject, StartDate, EndDate, AllDay, LabelName) values ('Late', @p0, @p1, 0, 'Unconfirmed')", Now.AddHours(-3), Now.AddHours(-2))
-        AppowintmentsChangingWizard.StartWork()
+        AppointmentsChangingWizard.StartWork()
         Dim R = Rows("select Subject, StartDate, AutoMoveCount, LabelName from Appointments order by Subject")
         Assert.Equal({"Capped", "Late", "Moved"}, R.Cast(Of DataRow).Select(Function(x) CStr(x(0))).ToArray)
         Assert.Equal({Today.AddDays(-1), Today.AddDays(1)}, {CDate(R(0)("StartDate")), CDate(R(2)("StartDate"))})
@@ -51,8 +51,8 @@ Public Class RuleTests
         Exec("delete from A1_PurchaseInvocesWorks; delete from A1_PurchaseInvoces; delete from A1_OrderWorks; delete from A1_Invoces; delete from A1_Store; delete from A1_Suppliers; delete from Customers")
         Dim Store = PurchaseUnits(Enumerable.Range(0, 101).Select(Function(i) T & i.ToString("000")).ToArray)
         Dim Connector As New TorladorConnector(0)
-        Dim Upload = Function(Type As TorladorOpreationTypeEnum) Connector.UploadOpreationList(New TorladorOpreationOptions With {.Type = Type, .TakeCredentialFromStore = True})
-        Upload(TorladorOpreationTypeEnum.Purchase)
+        Dim Upload = Function(Type As TorladorOperationTypeEnum) Connector.UploadOperationList(New TorladorOperationOptions With {.Type = Type, .TakeCredentialFromStore = True})
+        Upload(TorladorOperationTypeEnum.Purchase)
         Assert.Equal({1, 100}, Rows("select count(*) from A1_PurchaseInvocesWorks where Torlador_RC = '00000' group by Torlador_NotificationID order by count(*)").Cast(Of DataRow).Select(Function(x) CInt(x(0))).ToArray)
 
         Exec("insert into Customers (GLN) values (NULL); insert into Customers (GLN) values ('6281100000048')")
@@ -60,12 +60,12 @@ Public Class RuleTests
         Exec("insert into A1_OrderWorks (OrderID, Name, GTIN, SN, BN, ExpiredDate, Count, IsReturn) values
 ((select min(ID) from A1_Invoces), 'P', '06285074000109', @p0, 'B1', '2031-06-30', 1, 0), ((select min(ID) from A1_Invoces), 'P', '06285074000109', @p1, 'B1', '2031-06-30', 1, 0),
 ((select max(ID) from A1_Invoces), 'P', '06285074000109', @p2, 'B1', '2031-06-30', 1, 0), ((select min(ID) from A1_Invoces), 'P', '06285074000109', @p3, 'B1', '2031-06-30', 1, 0)", T & "000", T & "001", T & "002", T & "X")
-        Dim Summary = Upload(TorladorOpreationTypeEnum.Sale)
+        Dim Summary = Upload(TorladorOperationTypeEnum.Sale)
         Dim R = Rows("select SN, Torlador_NotificationID, Torlador_RC from A1_OrderWorks order by SN")
         Assert.Equal({"00000", "00000", "00000", "10211"}, R.Cast(Of DataRow).Select(Function(x) CStr(x(2))).ToArray)
         Assert.Equal({R(0)(1), R(0)(1)}, {R(1)(1), R(3)(1)})
         Assert.NotEqual(R(0)(1), R(2)(1))
         Assert.Equal("تم رفع 3 وحدة بنجاح، وتم رفع 1 وحدة مع وجود ملاحظات", Summary)
-        Assert.Equal("لا يوجد وحدات لرفعها", Upload(TorladorOpreationTypeEnum.Sale))
+        Assert.Equal("لا يوجد وحدات لرفعها", Upload(TorladorOperationTypeEnum.Sale))
     End Sub
 End Class

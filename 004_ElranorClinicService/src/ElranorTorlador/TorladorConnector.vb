@@ -48,12 +48,12 @@ Namespace ElranorTorlador
             Return value.Replace("'", "''")
         End Function
 
-        Public Shared Function GetOpreationList(options As TorladorOpreationOptions) As List(Of TorladorOpreationItem)
+        Public Shared Function GetOperationList(options As TorladorOperationOptions) As List(Of TorladorOperationItem)
             ' COL_LENGTH returns NULL when Customers has no GLN column; IsNull turns that into 0,
             ' so only a real column gives a value above 0.
             Dim isCustomerGLNColumnExist As Boolean = CInt(JS.Core.Global.Storage.GetObject("Select IsNull(COL_LENGTH('Customers','GLN'),0)", Nothing, Nothing)) > 0
             Dim sql As String = ""
-            If options.Type = TorladorOpreationTypeEnum.Sale OrElse options.Type = TorladorOpreationTypeEnum.SaleReturn Then
+            If options.Type = TorladorOperationTypeEnum.Sale OrElse options.Type = TorladorOperationTypeEnum.SaleReturn Then
                 sql = "
 Select
  InvWork.ID,
@@ -100,7 +100,7 @@ Where
                 If options.StoreId IsNot Nothing Then
                     filters.Add(" Inv.Store =  " & options.StoreId)
                 End If
-                If options.Type = TorladorOpreationTypeEnum.Sale Then
+                If options.Type = TorladorOperationTypeEnum.Sale Then
                     ' A sale is a non-return row with positive Count; a sale return is either
                     ' flagged as a return or has negative Count.
                     filters.Add(" (IsReturn = 0 and Count > 0 ) ")
@@ -112,7 +112,7 @@ Where
                 ' always added, so the filter list is never empty.
                 sql = sql & String.Join(" and ", filters)
 
-            ElseIf options.Type = TorladorOpreationTypeEnum.Purchase OrElse options.Type = TorladorOpreationTypeEnum.PurchaseReturn Then
+            ElseIf options.Type = TorladorOperationTypeEnum.Purchase OrElse options.Type = TorladorOperationTypeEnum.PurchaseReturn Then
                 sql = "
 Select 
 
@@ -155,7 +155,7 @@ Where
                     Throw New Exception
                 End If
 
-                If options.Type = TorladorOpreationTypeEnum.Purchase Then
+                If options.Type = TorladorOperationTypeEnum.Purchase Then
                     filters.Add(" (Count > 0 ) ")
                 Else 'PurchaseReturn
                     filters.Add(" (Count < 0 ) ")
@@ -221,7 +221,7 @@ LEFT JOIN
 
             ' Buffered is True, so Dapper materialises a List. The conversion to the List return
             ' type relies on this.
-            Dim result As IEnumerable(Of TorladorOpreationItem) = JS.Core.Global.Storage.Connection(Nothing).Query(Of TorladorOpreationItem)(sql, buffered:=True)
+            Dim result As IEnumerable(Of TorladorOperationItem) = JS.Core.Global.Storage.Connection(Nothing).Query(Of TorladorOperationItem)(sql, buffered:=True)
             Return result
         End Function
 
@@ -230,7 +230,7 @@ LEFT JOIN
         ''' resends items that already carry a notification id, but items whose RC is "0" or "00000"
         ''' are never resent.
         ''' </summary>
-        Public Function UploadOpreationList(options As TorladorOpreationOptions, Optional ForceUploadAll As Boolean = False) As String
+        Public Function UploadOperationList(options As TorladorOperationOptions, Optional ForceUploadAll As Boolean = False) As String
             Dim ErrorMessage As String = Nothing
             Dim TotalSuccessed As Integer = 0
 
@@ -242,14 +242,14 @@ LEFT JOIN
             ' Arabic for "no units to upload".
             Dim noItemsToSend As String = "لا يوجد وحدات لرفعها"
 
-            Dim itemsThatCanBeUploaded As List(Of TorladorOpreationItem) = GetOpreationList(options)
+            Dim itemsThatCanBeUploaded As List(Of TorladorOperationItem) = GetOperationList(options)
 
             If itemsThatCanBeUploaded.Count() = 0 Then
                 Return noItemsToSend
             End If
 
-            Dim uploadAbleItems As List(Of TorladorOpreationItem) = New List(Of TorladorOpreationItem)
-            For Each item As TorladorOpreationItem In itemsThatCanBeUploaded
+            Dim uploadAbleItems As List(Of TorladorOperationItem) = New List(Of TorladorOperationItem)
+            For Each item As TorladorOperationItem In itemsThatCanBeUploaded
                 ' "0" and "00000" mark an item as already accepted, so even a forced upload skips
                 ' it.
                 If (ForceUploadAll = False AndAlso String.IsNullOrEmpty(item.Torlador_NotificationID) = False) OrElse item.Torlador_RC = "0" OrElse item.Torlador_RC = "00000" Then
@@ -259,7 +259,7 @@ LEFT JOIN
             Next
 
             ' From here on, only the filtered items count, including in the final summary.
-            itemsThatCanBeUploaded = New List(Of TorladorOpreationItem)
+            itemsThatCanBeUploaded = New List(Of TorladorOperationItem)
             itemsThatCanBeUploaded.AddRange(uploadAbleItems)
 
             If itemsThatCanBeUploaded.Count = 0 Then
@@ -287,18 +287,18 @@ LEFT JOIN
                 Dim torladorService As Torlador.Service = GetTorladorService(userName, password)
 
                 'Split the items into chunks
-                Dim itemsChunk As List(Of List(Of TorladorOpreationItem)) = SplitListIntoChunks(userGroup.ToList(), 100)
+                Dim itemsChunk As List(Of List(Of TorladorOperationItem)) = SplitListIntoChunks(userGroup.ToList(), 100)
 
                 ' Chunks are sent from last to first. Each chunk's updates are written before the
                 ' next chunk is sent, so a failure later on keeps the earlier results.
                 For It As Integer = itemsChunk.Count() - 1 To 0 Step -1
 
-                    Dim chunkSubItems As List(Of TorladorOpreationItem) = itemsChunk(It)
+                    Dim chunkSubItems As List(Of TorladorOperationItem) = itemsChunk(It)
 
                     Dim ChunkInnerSql As String = ""
 
                     'Start Sending
-                    If options.Type = TorladorOpreationTypeEnum.Sale Then
+                    If options.Type = TorladorOperationTypeEnum.Sale Then
 
                         'It is good to have new chunk per toGln
                         Dim subGroupByToGln = chunkSubItems.GroupBy(Function(j) New With {Key j.Torlador_TOGLN}).ToList()
@@ -341,7 +341,7 @@ LEFT JOIN
                             End If
                         Next
 
-                    ElseIf options.Type = TorladorOpreationTypeEnum.SaleReturn Then
+                    ElseIf options.Type = TorladorOperationTypeEnum.SaleReturn Then
 
                         'It is good to have new chunk per toGln
                         Dim subGroupByToGln = chunkSubItems.GroupBy(Function(j) New With {Key j.Torlador_TOGLN}).ToList()
@@ -374,7 +374,7 @@ LEFT JOIN
                             End If
                         Next
 
-                    ElseIf options.Type = TorladorOpreationTypeEnum.Purchase Then
+                    ElseIf options.Type = TorladorOperationTypeEnum.Purchase Then
 
                         ' Purchases are not split by sender GLN; each chunk goes out in one Accept
                         ' call.
@@ -398,7 +398,7 @@ LEFT JOIN
                                 End If
                             Next
                         End If
-                    ElseIf options.Type = TorladorOpreationTypeEnum.PurchaseReturn Then
+                    ElseIf options.Type = TorladorOperationTypeEnum.PurchaseReturn Then
 
                         'It is good to have new chunk per toGln
                         Dim subGroupByToGln = chunkSubItems.GroupBy(Function(j) New With {Key j.Torlador_TOGLN}).ToList()
@@ -460,7 +460,7 @@ LEFT JOIN
             Return ErrorMessage
         End Function
 
-        Private Function GetSaleProduct(item As TorladorOpreationItem) As Torlador.PharmacySaleService.product
+        Private Function GetSaleProduct(item As TorladorOperationItem) As Torlador.PharmacySaleService.product
             Dim product = New Torlador.PharmacySaleService.product
 
             product.BN = item.BN
@@ -476,7 +476,7 @@ LEFT JOIN
             Return product
         End Function
 
-        Private Function GetSaleCancelProduct(item As TorladorOpreationItem) As Torlador.PharmacySaleCancelService.product
+        Private Function GetSaleCancelProduct(item As TorladorOperationItem) As Torlador.PharmacySaleCancelService.product
             Dim product = New Torlador.PharmacySaleCancelService.product
 
             product.BN = item.BN
@@ -490,7 +490,7 @@ LEFT JOIN
             Return product
         End Function
 
-        Private Function GetAcceptProduct(item As TorladorOpreationItem) As Torlador.AcceptService.product
+        Private Function GetAcceptProduct(item As TorladorOperationItem) As Torlador.AcceptService.product
             Dim product = New Torlador.AcceptService.product
 
             product.BN = item.BN
@@ -503,7 +503,7 @@ LEFT JOIN
             Return product
         End Function
 
-        Private Function GetReturnProduct(item As TorladorOpreationItem) As Torlador.ReturnService.product
+        Private Function GetReturnProduct(item As TorladorOperationItem) As Torlador.ReturnService.product
             Dim product = New Torlador.ReturnService.product
 
             product.BN = item.BN

@@ -1,8 +1,8 @@
 Namespace ElranorTorlador
     ''' <summary>
-    ''' One unit row of GetOpreationList; Dapper fills it by column name.
+    ''' One unit row of GetOperationList; Dapper fills it by column name.
     ''' </summary>
-    Public Class TorladorOpreationItem
+    Public Class TorladorOperationItem
         Public Property ID As Integer
         Public Property ParentID As Integer?
         Public Property ItemName As String

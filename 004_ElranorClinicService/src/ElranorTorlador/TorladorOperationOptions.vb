@@ -1,10 +1,10 @@
 Namespace ElranorTorlador
     ''' <summary>
-    ''' What GetOpreationList reads: the type, an optional invoice date range (both or neither), an
+    ''' What GetOperationList reads: the type, an optional invoice date range (both or neither), an
     ''' optional store, and the credentials used when they are not taken from each store.
     ''' </summary>
-    Public Class TorladorOpreationOptions
-        Public Property Type As TorladorOpreationTypeEnum
+    Public Class TorladorOperationOptions
+        Public Property Type As TorladorOperationTypeEnum
         Public Property StartDate As Date?
         Public Property EndDate As Date?
         Public Property StoreId As Integer?

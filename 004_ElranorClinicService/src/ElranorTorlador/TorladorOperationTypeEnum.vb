@@ -6,7 +6,7 @@ Namespace ElranorTorlador
     ''' <summary>
     ''' Values count from zero in order, so add new ones at the end.
     ''' </summary>
-    Public Enum TorladorOpreationTypeEnum
+    Public Enum TorladorOperationTypeEnum
         Sale
         SaleReturn
         Purchase

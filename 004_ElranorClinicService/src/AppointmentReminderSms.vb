@@ -9,7 +9,7 @@ Imports System.Globalization
 ''' Reads the reminder settings once, when constructed, so a settings change takes effect only in a
 ''' new instance. There are two reminder slots, and each has its own lead time and template.
 ''' </summary>
-Public Class AppointmentRemiderSms
+Public Class AppointmentReminderSms
 
     Dim Sms1Enab As Boolean
     Dim Sms1Hour As String

@@ -1,6 +1,6 @@
 Imports Elranor.Core.Sql
 
-Public Module AppowintmentsChangingWizard
+Public Module AppointmentsChangingWizard
     Private AppArriaivalStartH As TimeSpan
     Private AppArriaivalEndH As TimeSpan
 #Region "_________________ SettingsFromClinicInfo ______________"
@@ -150,7 +150,7 @@ VALUES
             End If
         Catch ex As Exception
             ' Errors are logged and swallowed, so the caller never sees a failure.
-            Elranor.Core.Method.CreatError("     ---- Error When AppowintmentsChangingWizard Work -----" & ex.ToString)
+            Elranor.Core.Method.CreatError("     ---- Error When AppointmentsChangingWizard Work -----" & ex.ToString)
         End Try
     End Sub
 End Module
