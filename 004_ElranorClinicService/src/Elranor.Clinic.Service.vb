@@ -75,7 +75,6 @@ Module Methodes
         Dim SmsOutAPISend As String = ""
         Dim SmsOutAPIBalance As String = ""
         Dim SmsOutAPIType As String = ""
-        Dim SmsOutAPIDisable As String = ""
         ' If SmsOutAPIType matches no case below, this stays at the enum's zero value.
         Dim OutApiType As SMS.OutApiTypeEnum
         Dim DisableCode As String = ""
@@ -136,7 +135,6 @@ Module Methodes
         End If
     End Function
     Public Function GetAppName() As String
-        Dim AppName As String = "Elranor.Clinic.Service"
-        Return AppName
+        Return "Elranor.Clinic.Service"
     End Function
 End Module

@@ -523,11 +523,10 @@ LEFT JOIN
         ''' above zero.
         ''' </summary>
         Private Function SplitListIntoChunks(Of t)(keys As List(Of t), chunkSize As Integer) As List(Of List(Of t))
-            Dim chunkList = keys.Select(Function(x, i) New With {.Index = i, .Value = x}).
+            Return keys.Select(Function(x, i) New With {.Index = i, .Value = x}).
                    GroupBy(Function(x) x.Index \ chunkSize).
                    Select(Function(x) x.Select(Function(v) v.Value).ToList()).
                    ToList()
-            Return chunkList
         End Function
 
     End Class
