@@ -1,4 +1,4 @@
-#region ï»¿Using Namespaces
+#region Using Namespaces
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -63,8 +63,7 @@ namespace Torlador
             // are rows. UNION ALL keeps every row and neither removes duplicates nor sorts, so
             // consumers that need an order should sort by Id. An empty catalogue would give "",
             // which is not a valid query.
-            var finalQuery = String.Join(Environment.NewLine + "UNION ALL" + Environment.NewLine, errorQueries);
-            return finalQuery;
+            return String.Join(Environment.NewLine + "UNION ALL" + Environment.NewLine, errorQueries);
         }
 
         /// <summary>

@@ -4,26 +4,16 @@ using System.Net;
 using System.Net.Security;
 using System.ServiceModel;
 using System.ServiceModel.Security;
-using 
-    Torlador.AcceptDispatchService;
-using 
-    Torlador.AcceptService;
-using 
-    Torlador.DispatchDetailService;
-using 
-    Torlador.DrugListService;
-using 
-    Torlador.ErrorCodeListService;
-using 
-    Torlador.PackageQueryService;
-using 
-    Torlador.PharmacySaleService;
-using 
-    Torlador.PharmacySaleCancelService;
-using 
-    Torlador.ReturnService;
-using 
-    Torlador.StakeholderListService;
+using Torlador.AcceptDispatchService;
+using Torlador.AcceptService;
+using Torlador.DispatchDetailService;
+using Torlador.DrugListService;
+using Torlador.ErrorCodeListService;
+using Torlador.PackageQueryService;
+using Torlador.PharmacySaleService;
+using Torlador.PharmacySaleCancelService;
+using Torlador.ReturnService;
+using Torlador.StakeholderListService;
 
 namespace Torlador
 {
@@ -163,7 +153,7 @@ namespace Torlador
 
         public errorDto[] GetErrorList()
         {
-            // GetErrorList does not go through MakeRquest, so every failure here is thrown to the
+            // GetErrorList does not go through MakeRequest, so every failure here is thrown to the
             // caller, not mapped to an Error.
             CheckSSLKind();
             var res = ErrorCodeListService.getErrorCodeList(new errorCodeListServiceRequest());
@@ -184,8 +174,7 @@ namespace Torlador
                 TOGLN = toGLN,
                 PRODUCTLIST = products,
             };
-            var res = MakeRquest(() => PharmacySaleService.notifyPharmacySale(request));
-            return res;
+            return MakeRequest(() => PharmacySaleService.notifyPharmacySale(request));
         }
 
         /// <summary>
@@ -199,8 +188,7 @@ namespace Torlador
                 TOGLN = toGLN,
                 PRODUCTLIST = products,
             };
-            var res = MakeRquest(() => PharmacySaleCancelService.notifyPharmacySaleCancel(request));
-            return res;
+            return MakeRequest(() => PharmacySaleCancelService.notifyPharmacySaleCancel(request));
         }
 
         public Tuple<returnServiceResponse, Error> Return(string toGLN, Torlador.ReturnService.product[] products)
@@ -210,8 +198,7 @@ namespace Torlador
                 TOGLN = toGLN,
                 PRODUCTLIST = products,
             };
-            var res = MakeRquest(() => ReturnService.notifyReturn(request));
-            return res;
+            return MakeRequest(() => ReturnService.notifyReturn(request));
         }
 
         public Tuple<acceptServiceResponse, Error> Accept(Torlador.AcceptService.product[] products)
@@ -220,8 +207,7 @@ namespace Torlador
             {
                 PRODUCTLIST = products
             };
-            var res = MakeRquest(() => AcceptService.notifyAccept(request));
-            return res;
+            return MakeRequest(() => AcceptService.notifyAccept(request));
         }
 
         public Tuple<acceptDispatchServiceResponse, Error> AcceptDispatch(string notificationId)
@@ -230,8 +216,7 @@ namespace Torlador
             {
                 DISPATCHNOTIFICATIONID = notificationId
             };
-            var res = MakeRquest(() => AcceptDispatchService.notifyAccept(request));
-            return res;
+            return MakeRequest(() => AcceptDispatchService.notifyAccept(request));
         }
 
         public Tuple<dispatchDetailServiceResponse, Error> DispatchDetail(string notificationId)
@@ -242,8 +227,7 @@ namespace Torlador
             };
             // The dispatch-detail client's operation is named notifyAccept, the same as on the
             // accept-dispatch client.
-            var res = MakeRquest(() => DispatchDetailService.notifyAccept(request));
-            return res;
+            return MakeRequest(() => DispatchDetailService.notifyAccept(request));
         }
 
         /// <summary>
@@ -251,7 +235,7 @@ namespace Torlador
         /// exceptions whose message is a key in ErrorHelper.Errors become an Error; every other
         /// exception is rethrown.
         /// </summary>
-        private Tuple<T, Error> MakeRquest<T>(Func<T> action)
+        private Tuple<T, Error> MakeRequest<T>(Func<T> action)
         {
             // The protocol is applied just before each call, not in the constructor, so it is
             // reapplied even if other code changed the process-wide setting in between.
