@@ -53,7 +53,7 @@ Public Class AppointmentReminderSms
 
         SelectSql = GetSQL(SmsNumber)
 
-        DT = Sql.GetDataTable(SelectSql, Nothing, "", 300, Nothing)
+        DT = Sql.GetDataTable(SelectSql, Nothing, "", Sql.DefaultTimeOut, Nothing)
 
         For Each Row In DT.Rows
 
@@ -106,7 +106,7 @@ Public Class AppointmentReminderSms
             WHERE 
             SmsAppID = " & CurrentAppID & " and
             Code ='" & Code & "'"
-        Dim DT = Sql.GetDataTable(SelectSql, Nothing, "", 300, Nothing)
+        Dim DT = Sql.GetDataTable(SelectSql, Nothing, "", Sql.DefaultTimeOut, Nothing)
         If DT.Rows.Count > 0 Then
             Dim d = If(IsDBNull(DT.Rows(0)("Disabled")), False, DT.Rows(0)("Disabled"))
             ' A Disabled log row stops this slot for this appointment for good. The appointment
@@ -115,7 +115,7 @@ Public Class AppointmentReminderSms
         End If
 
         Method.CheckLocalMobileNumber(CustPhone, Methodes.LocalCityCode, Methodes.LocalNumberRang, True)
-        Dim DTDr = Sql.GetDataTable("select isnull(DrClinicNum,'') as DrClinicNum,isnull(ReciveAppSMSReminder,0) as ReciveAppSMSReminder,isnull(DrPhone,'') as DrPhone from Drs where DrID =  " & DrID, Nothing, "", 300, Nothing)
+        Dim DTDr = Sql.GetDataTable("select isnull(DrClinicNum,'') as DrClinicNum,isnull(ReciveAppSMSReminder,0) as ReciveAppSMSReminder,isnull(DrPhone,'') as DrPhone from Drs where DrID =  " & DrID, Nothing, "", Sql.DefaultTimeOut, Nothing)
         Dim DrClinicNumber = ""
         Dim ReciveAppSMSReminder As Boolean = False
         Dim DrPhone = ""
@@ -170,7 +170,7 @@ SmsID = @SmsID"
             ' The provider response decides Disabled, which the check above uses to block later
             ' sends.
             Para.Add("@Disabled", res.ShouldDisableSMS)
-            Sql.SetData(SetSql, Para, "", 300)
+            Sql.SetData(SetSql, Para, "", Sql.DefaultTimeOut)
 
         Else
             Dim InSertSql = "
@@ -198,16 +198,16 @@ convert(date,getdate()),convert(Time,getdate()),@SmsStatue,
             Para.Add("@AccountSenderName", Methodes.SMSFunction.SenderName)
             Para.Add("@APIResponse", res.APIResponse)
             Para.Add("@Disabled", res.ShouldDisableSMS)
-            Sql.SetData(InSertSql, Para, "", 300)
+            Sql.SetData(InSertSql, Para, "", Sql.DefaultTimeOut)
 
         End If
 
         ' Only slots 1 and 2 are marked. Any other number would send on every pass.
         Select Case SmsNumber
             Case 1
-                Sql.SetData("UPDATE Appointments SET CustReminderSms1 = " & Status & " WHERE (UniqueID = " & CurrentAppID & "); ", Nothing, "", 300)
+                Sql.SetData("UPDATE Appointments SET CustReminderSms1 = " & Status & " WHERE (UniqueID = " & CurrentAppID & "); ", Nothing, "", Sql.DefaultTimeOut)
             Case 2
-                Sql.SetData("UPDATE Appointments SET CustReminderSms2 = " & Status & " WHERE (UniqueID = " & CurrentAppID & "); ", Nothing, "", 300)
+                Sql.SetData("UPDATE Appointments SET CustReminderSms2 = " & Status & " WHERE (UniqueID = " & CurrentAppID & "); ", Nothing, "", Sql.DefaultTimeOut)
         End Select
 
     End Sub

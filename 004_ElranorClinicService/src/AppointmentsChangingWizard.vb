@@ -48,7 +48,7 @@ Public Module AppointmentsChangingWizard
                 If OldAppNotChangedToNotAttend Then ' لو فعال تغيير المواعيد الفائتة الغير اتغيرت الي غاب 
                     ' This runs before the move step so appointments marked NotAttend here can be
                     ' moved in the same run.
-                    Sql.SetData("update Appointments set LabelName = (Select top 1 AppTypeTxt from AppType where [Type] = 'NotAttend' ) from Appointments as a left join AppType as b on a.LabelName = b.AppTypeTxt where (b.type = 'UnConv' or b.type = 'Conv') and EndDate < getdate() ",, TimeOut:=300)
+                    Sql.SetData("update Appointments set LabelName = (Select top 1 AppTypeTxt from AppType where [Type] = 'NotAttend' ) from Appointments as a left join AppType as b on a.LabelName = b.AppTypeTxt where (b.type = 'UnConv' or b.type = 'Conv') and EndDate < getdate() ",, TimeOut:=Sql.DefaultTimeOut)
                 End If
 
                 'Change Old Appointments with out change it from notAttend/NoResponse to Wait next day automaticly
@@ -57,7 +57,7 @@ Public Module AppointmentsChangingWizard
                     ' branch; timed rows qualify only by an EndDate in the last 7 days. The 7 is
                     ' fixed, while OldAppNotChangedToWaitNextDayDays is pasted in as the cap on
                     ' AutoMoveCount, not as a day count.
-                    Dim Dt = Sql.GetDataTable("select * from Appointments as a left join AppType as b on a.LabelName = b.AppTypeTxt where (b.type = 'NotAttend') and ((EndDate between DATEADD(day,-7, GETDATE()) and GetDate() ) or (StartDate between DATEADD(day,-7, GETDATE()) and GetDate() ) and AllDay = 1 )  and  (a.AutoMoveDone is null or a.AutoMoveDone = 0)   and (a.AutoMoveCount is null or a.AutoMoveCount < @MovementCount)".Replace("@MovementCount", OldAppNotChangedToWaitNextDayDays), TimeOut:=300)
+                    Dim Dt = Sql.GetDataTable("select * from Appointments as a left join AppType as b on a.LabelName = b.AppTypeTxt where (b.type = 'NotAttend') and ((EndDate between DATEADD(day,-7, GETDATE()) and GetDate() ) or (StartDate between DATEADD(day,-7, GETDATE()) and GetDate() ) and AllDay = 1 )  and  (a.AutoMoveDone is null or a.AutoMoveDone = 0)   and (a.AutoMoveCount is null or a.AutoMoveCount < @MovementCount)".Replace("@MovementCount", OldAppNotChangedToWaitNextDayDays), TimeOut:=Sql.DefaultTimeOut)
                     For Each DR In Dt.Rows
                         Dim AllDay As Boolean = If(IsDBNull(DR("AllDay")), False, DR("AllDay"))
                         Dim UniqueID As Integer = If(IsDBNull(DR("UniqueID")), 0, DR("UniqueID"))
@@ -81,7 +81,7 @@ Public Module AppointmentsChangingWizard
                         If AllDay Then
                             ' All-day rows are moved in place and AutoMoveCount grows by one, so
                             ' the cap from the settings eventually stops repeated moves.
-                            Sql.SetData("Update Appointments set Description = @Description, StartDate = @StartDate,EndDate = @EndDate,AutoMoveCount = isnull(AutoMoveCount,0) + 1 where UniqueID = " & UniqueID, Dic, TimeOut:=300)
+                            Sql.SetData("Update Appointments set Description = @Description, StartDate = @StartDate,EndDate = @EndDate,AutoMoveCount = isnull(AutoMoveCount,0) + 1 where UniqueID = " & UniqueID, Dic, TimeOut:=Sql.DefaultTimeOut)
                         Else
                             'Move ToDayApp and Insert New One For Next Date
                             Dim NewApp As String = <x>
@@ -121,11 +121,11 @@ VALUES
                             Dic.Add("@StatuName", GetDBColumnValue(DR, "StatuName"))
                             Dic.Add("@LabelName", GetDBColumnValue(DR, "LabelName"))
                             Dic.Add("@WorkTimeType", GetDBColumnValue(DR, "WorkTimeType"))
-                            Sql.SetData(NewApp, Dic, TimeOut:=300)
+                            Sql.SetData(NewApp, Dic, TimeOut:=Sql.DefaultTimeOut)
                             ' The original is flagged only after the copy is inserted, so the next
                             ' run does not copy it again; a failure between the two statements
                             ' leaves it eligible.
-                            Sql.SetData("Update Appointments set AutoMoveDone = 1 where UniqueID = " & UniqueID,, TimeOut:=300)
+                            Sql.SetData("Update Appointments set AutoMoveDone = 1 where UniqueID = " & UniqueID,, TimeOut:=Sql.DefaultTimeOut)
                         End If
                     Next
                 End If
@@ -146,7 +146,7 @@ VALUES
                 DicEvent.Add("@Comment", "معالجة المواعيد")
                 ' The log row is written last, so a run that throws leaves no row and a later call
                 ' inside the window retries both steps.
-                Sql.SetData(InserQuery, DicEvent, TimeOut:=300)
+                Sql.SetData(InserQuery, DicEvent, TimeOut:=Sql.DefaultTimeOut)
             End If
         Catch ex As Exception
             ' Errors are logged and swallowed, so the caller never sees a failure.

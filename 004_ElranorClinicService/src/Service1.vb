@@ -140,7 +140,7 @@ Public Class Service1
         ' Re-armed only after all four uploads finish, so the next run starts one full interval
         ' after this one ends; not after OnStop has disposed it.
         SyncLock lockobj
-            If TorladorTimer IsNot Nothing Then TorladorTimer.Change(torladorTimerInterval, -1)
+            If TorladorTimer IsNot Nothing Then TorladorTimer.Change(torladorTimerInterval, Threading.Timeout.Infinite)
         End SyncLock
     End Sub
     Public Sub New()
@@ -333,7 +333,7 @@ Public Class Service1
             selectParams.Add("@SmsType", SmsType)
             selectParams.Add("@Code", Code)
             Dim dt = Sql.Sql.GetDataTable("
-                            select * from sms where SmsType = @SmsType and code = @Code", selectParams, "", 300, Nothing)
+                            select * from sms where SmsType = @SmsType and code = @Code", selectParams, "", Sql.Sql.DefaultTimeOut, Nothing)
             If dt.Rows.Count = 0 Then
                 Dim SmsText As String = ""
                 Dim numbers As String = ""
@@ -378,7 +378,7 @@ NULL,NULL, @Code,
 @AccountSenderName,@APIResponse,@IsScheduled)
 "
 
-                Sql.Sql.SetData(ScriptSql, params, "", 300)
+                Sql.Sql.SetData(ScriptSql, params, "", Sql.Sql.DefaultTimeOut)
             End If
         Next
     End Sub

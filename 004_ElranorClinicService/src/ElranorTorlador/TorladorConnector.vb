@@ -442,7 +442,7 @@ LEFT JOIN
 
                     ' Nothing is written when every call in the chunk failed.
                     If ChunkInnerSql <> "" Then
-                        Elranor.Core.Sql.Sql.SetData(ChunkInnerSql, Nothing, "", 300)
+                        Elranor.Core.Sql.Sql.SetData(ChunkInnerSql, Nothing, "", Elranor.Core.Sql.Sql.DefaultTimeOut)
                     End If
 
                 Next
