@@ -369,7 +369,7 @@ Public Module Method
     Public Function FromSqlScriptToArray(ByVal S As String, Optional Par As Dictionary(Of String, Object) = Nothing) As String()
         ' Only the first column is kept, and Field(Of String) throws if that column is not
         ' string-typed.
-        Return GetDataTable(S, Par, "", 300, Nothing).AsEnumerable.Select(Function(r) r.Field(Of String)(0)).ToArray
+        Return GetDataTable(S, Par, "", DefaultTimeOut, Nothing).AsEnumerable.Select(Function(r) r.Field(Of String)(0)).ToArray
     End Function
 
     Public Function SortWord(ByVal Str As String, Optional Asc As Boolean = True)
